@@ -347,4 +347,59 @@ Partial Public Class MainForm
 
     End Sub
 
+    ''' <summary>
+    ''' Writes one ear's baseline as an .agm record, the twin of Save_Current_Audiogram_File: seven
+    ''' comma-separated fields from 500 Hz to 8 kHz, NR above HLMax, empty where there is no data.
+    ''' </summary>
+    Private Sub Save_Baseline_Audiogram_File(ByVal left As Boolean)
+
+        Dim DataString As String = ""
+        Dim First As Short
+        Dim States() As Boolean
+        Dim myStream As StreamWriter
+
+        Dim MySaveFileDialog As New SaveFileDialog
+        MySaveFileDialog.Filter = "TELROMEX (*.agm)|*.agm|All Files (*.*)|*.*"
+        MySaveFileDialog.FileName = ""
+        MySaveFileDialog.InitialDirectory = TempAudiogramPath
+        MySaveFileDialog.DefaultExt = ".agm"
+        MySaveFileDialog.OverwritePrompt = True
+        MySaveFileDialog.Title = "Save audiogram file..."
+
+        If MySaveFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+
+        If left = True Then
+            LeftBaselineFilename = MySaveFileDialog.FileName
+            First = BaselineLeft500
+            States = New Boolean() {BaselineLeft500DataState, BaselineLeft1KDataState, BaselineLeft2KDataState, BaselineLeft3KDataState, BaselineLeft4KDataState, BaselineLeft6KDataState, BaselineLeft8KDataState}
+        Else
+            RightBaselineFilename = MySaveFileDialog.FileName
+            First = BaselineRight500
+            States = New Boolean() {BaselineRight500DataState, BaselineRight1KDataState, BaselineRight2KDataState, BaselineRight3KDataState, BaselineRight4KDataState, BaselineRight6KDataState, BaselineRight8KDataState}
+        End If
+        TempAudiogramPath = GetPath(MySaveFileDialog.FileName)
+
+        For i As Short = 0 To 6
+            If i > 0 Then DataString = DataString & ","
+            If States(i) = True Then
+                If Baseline(First + i) > HLMax Then
+                    DataString = DataString & "NR"
+                Else
+                    DataString = DataString & CStr(Baseline(First + i))
+                End If
+            End If
+        Next i
+
+        Try
+            myStream = New StreamWriter(MySaveFileDialog.FileName)
+            myStream.WriteLine(DataString)
+            myStream.Close()
+        Catch ex As UnauthorizedAccessException
+            MessageBox.Show(message016)
+        Catch ex As SystemException
+            MessageBox.Show(message015)
+        End Try
+
+    End Sub
+
 End Class
