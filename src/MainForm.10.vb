@@ -300,7 +300,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_AgeCorrectionCharts.Click
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_AgeCorrectionCharts.Click, Menu_View_OSHAAgeCorrectionCharts.Click
         ' Menu_Help_AgeCorrectionCharts.Click
 
         Dim Temp As New Charts
@@ -340,6 +340,17 @@ Partial Public Class MainForm
         ' The handler is attached before Show so the closing of the settings form is always seen.
         AddHandler Temp.Closing, AddressOf Settings_Closing
 
+        Temp.Show()
+
+    End Sub
+
+    Private Sub Menu_Edit_CaseNotes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Edit_CaseNotes.Click
+        ' Menu_Edit_CaseNotes.Click
+
+        Dim Temp As New CaseNotes
+
+        Me.AddOwnedForm(Temp)
+        AddHandler Temp.Closing, AddressOf CaseNotes_Closing
         Temp.Show()
 
     End Sub

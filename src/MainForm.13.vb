@@ -25,6 +25,9 @@ Partial Public Class MainForm
 		' Index is the cell the context menu was opened on. It is shown as selected only after the
 		' file loads.
 		Index = GetIndex(CurrentRightContextMenu.SourceControl)
+		' The file clears SplitRight and the row is rebuilt unsplit, so a cell after the split 1 kHz
+		' pair moves down by one.
+		If SplitRight AndAlso Index > CurrentRight1KSplitLeft Then Index = CType(Index - 1, Short)
 
 		ErrorInDataFile = True
 		Open_Audiogram_File()
@@ -493,6 +496,7 @@ Partial Public Class MainForm
 		If HL < HLMax Then
 			HL = HL + IncreaseLevelIncrement
 			Level_Label.Text = HL
+			Level_Label.Tag = CInt(HL / 5) + 3
 		End If
 
 		'display the PTA answer tally header to reflect the current HL level to answer "yes" or "no" for
@@ -515,6 +519,7 @@ Partial Public Class MainForm
 				HL += 5
 			End If
 			Level_Label.Text = HL
+			Level_Label.Tag = CInt(HL / 5) + 3
 		End If
 
 		Scroll_Tally(HL)

@@ -301,7 +301,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub Menu_File_Exit_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
-                Handles Menu_File_Exit.Click
+                Handles Menu_File_Exit.Click, Me.Closing
 
         Exit_Point()
 

@@ -54,6 +54,7 @@ Partial Public Class MainForm
         DecreaseLevelButton.Text = "- " & DecreaseLevelIncrement
 
         Level_Label.Text = HL
+        Level_Label.Tag = CInt(HL / 5) + 3
 
 
         TempAudiogramPath = root & "User\Audiograms\"

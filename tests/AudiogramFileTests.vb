@@ -23,4 +23,19 @@ Public Class AudiogramFileTests
         Assert.Equal(Path, GetField(Main, "RightBaselineFilename"))
     End Sub
 
+    <Fact>
+    Public Sub RightOpenAudiogramFromTheRight8kCellWhileSplitLoadsTheRightEar()
+        Dim Main As MainForm = StartMainForm()
+        Dim Path As String = IO.Path.GetFullPath("right.agm")
+        File.WriteAllText(Path, "5,10,15,NR,25,,35" & vbCrLf)
+        ' Both 1 kHz pairs are split, so the right 8 kHz cell is the 16th.
+        OpenMenuOn(Main.CurrentRightContextMenu, CurrentCell(Main, 16))
+        WhenShown(Sub(dialog) ChooseFile(dialog, Path))
+        Main.CurrentRightContextMenuOpenAudiogram.PerformClick()
+        ' The right 1 kHz is one cell now: right 500 Hz to 8 kHz are cells 9 to 15.
+        Assert.Equal({"5", "10", "15", "NR", "25", "", "35"}, Enumerable.Range(9, 7).Select(Function(i) CurrentCell(Main, i).Text))
+        Assert.False(MainForm.CurrentRight6KDataState)
+        Assert.Equal(Path, GetField(Main, "RightCurrentFilename"))
+    End Sub
+
 End Class

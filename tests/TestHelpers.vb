@@ -9,9 +9,7 @@ Module TestHelpers
 
     ''' <summary>Writes TELROMEX.cfg, then opens a main window on a cleared case, as the program starts.</summary>
     Function StartMainForm(Optional ByVal gettingStarted As Boolean = False, Optional ByVal hlStep As Integer = 5) As MainForm
-        For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            Open.Dispose()
-        Next
+        DisposeOpenForms()
         File.WriteAllText("TELROMEX.cfg", "GettingStarted=" & gettingStarted & vbCrLf & "HLStep=" & hlStep & vbCrLf)
         MainForm.Comments = Nothing
         MainForm.CaseLocation = Nothing
@@ -22,12 +20,19 @@ Module TestHelpers
         Return Main
     End Function
 
+    ''' <summary>Disposes the windows earlier tests left open (Dispose, unlike Close, does not raise Closing).</summary>
+    Sub DisposeOpenForms()
+        For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            Open.Dispose()
+        Next
+    End Sub
+
     Function GetField(ByVal target As Object, ByVal name As String) As Object
-        Return GetType(MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).GetValue(target)
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).GetValue(target)
     End Function
 
     Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
-        GetType(MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).SetValue(target, value)
+        target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).SetValue(target, value)
     End Sub
 
     Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
@@ -41,6 +46,12 @@ Module TestHelpers
     ''' <summary>Clicks a current cell with the left mouse button, as Current_MouseClick sees it.</summary>
     Sub ClickCell(ByVal main As MainForm, ByVal index As Integer)
         CallPrivate(main, "Current_MouseClick", CurrentCell(main, index), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+    End Sub
+
+    ''' <summary>Right-clicks a control that carries a context menu: the menu's source becomes the control and its Popup runs.</summary>
+    Sub OpenMenuOn(ByVal menu As ContextMenu, ByVal target As Control)
+        GetType(ContextMenu).GetField("src_control", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(menu, target)
+        GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Runs act on the next modal window once it shows; the returned list gathers the texts of the windows answered.</summary>

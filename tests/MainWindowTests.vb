@@ -1,0 +1,76 @@
+Imports System.IO
+
+''' <summary>The main window's own jobs: closing it, Case Notes, the charts menu item, the Tone button.</summary>
+Public Class MainWindowTests
+
+    <Fact>
+    Public Sub ClosingTheWindowWritesTheConfigAndEndsTheProgram()
+        Dim Folder As String = Nothing
+        DisposeOpenForms()
+        Dim Program As Process = StartProgram("GettingStarted=False" & vbCrLf & "HLStep=10" & vbCrLf, Folder)
+        CloseWindow(MainForm.TitleString)
+        Assert.True(Program.WaitForExit(20000))
+        Assert.Equal(0, Program.ExitCode)
+        ' Rewritten by Config.Store (Exit_Point's work): its own line ends, the values as read.
+        Assert.Equal("GettingStarted=False" & Environment.NewLine & "HLStep=10" & Environment.NewLine, File.ReadAllText(Path.Combine(Folder, "TELROMEX.cfg")))
+    End Sub
+
+    <Fact>
+    Public Sub CaseNotesOkKeepsTheCommentsAndMarksTheCaseEdited()
+        Dim Main As MainForm = StartMainForm()
+        Assert.False(Main.Menu_File_Save.Enabled)
+        Main.Menu_Edit_CaseNotes.PerformClick()
+        Dim Notes As CaseNotes = Application.OpenForms.OfType(Of CaseNotes)().Single()
+        Assert.Equal("Untitled", Notes.CaseLocation.Text)
+        Notes.CommentsBox.Text = "Retest in six months"
+        Notes.OK.PerformClick()
+        Assert.Equal("Retest in six months", MainForm.Comments)
+        Assert.True(MainForm.CaseEdited)
+        Assert.True(Main.Menu_File_Save.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub CaseNotesCancelLeavesTheComments()
+        Dim Main As MainForm = StartMainForm()
+        Main.Menu_Edit_CaseNotes.PerformClick()
+        Dim Notes As CaseNotes = Application.OpenForms.OfType(Of CaseNotes)().Single()
+        Notes.CommentsBox.Text = "Not kept"
+        Notes.Cancel.PerformClick()
+        Assert.Null(MainForm.Comments)
+        Assert.False(Main.Menu_File_Save.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ViewOshaChartsOpensTheChartsFromTheDatFiles()
+        Dim Main As MainForm = StartMainForm()
+        Main.Menu_View_OSHAAgeCorrectionCharts.PerformClick()
+        Dim Chart As Charts = Application.OpenForms.OfType(Of Charts)().Single()
+        Dim Male As Label(,) = CType(GetField(Chart, "Box"), Label(,))
+        Dim Female As Label(,) = CType(GetField(Chart, "BoxF"), Label(,))
+        Assert.Equal({"60", "13", "23", "33"}, Enumerable.Range(1, 4).Select(Function(c) Male(c, 41).Text))
+        Assert.Equal({"45", "8", "10", "10"}, Enumerable.Range(1, 4).Select(Function(c) Female(c, 26).Text))
+    End Sub
+
+    <Fact>
+    Public Sub ToneAtTheTopLevelShowsMaxOutputUntilTheTimerTicks()
+        Dim Main As MainForm = StartMainForm()
+        Dim MaxOut As Label = CType(GetField(Main, "MaxOutLabel"), Label)
+        ClickCell(Main, 4)
+        Main.Tone_Button.PerformClick()
+        Assert.Equal(Color.FromArgb(255, 0, 0), Main.Tone_Button.BackColor)
+        Assert.True(Main.Timer1.Enabled)
+        Assert.False(MaxOut.Visible)
+        ' 30 dB up to 90 dB in steps of 5.
+        For i As Integer = 1 To 12
+            Main.IncreaseLevelButton.PerformClick()
+        Next
+        Assert.Equal("90", Main.Level_Label.Text)
+        Main.Tone_Button.PerformClick()
+        Assert.True(MaxOut.Visible)
+        CallPrivate(Main, "Timer1_Tick", Main.Timer1, EventArgs.Empty)
+        Assert.False(MaxOut.Visible)
+        Assert.Equal(Color.Maroon, Main.Tone_Button.BackColor)
+        Assert.False(Main.Timer1.Enabled)
+    End Sub
+
+End Class
