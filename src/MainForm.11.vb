@@ -663,6 +663,9 @@ Partial Public Class MainForm
                 Build_LeftAgeCorrectedBanner()
                 Build_RightAgeCorrectedBanner()
             End If
+        Else
+            If Not LeftAgeCorrectedBanner Is Nothing Then LeftAgeCorrectedBanner.Dispose()
+            If Not RightAgeCorrectedBanner Is Nothing Then RightAgeCorrectedBanner.Dispose()
         End If
 
         If ViewAverageHLState = True Then

@@ -632,7 +632,8 @@ Label100:
             'draw row
             Build_Current_Row(CType(Table.Left, Short), CType(BottomRow, Short))
 
-            'Highlight selected current cell
+            'Highlight selected current cell (Re_Display selects CurrentCell, so it follows the cell too)
+            CurrentCell = Index
             CurrentLabel(Index).BackColor = LeftCellSelectedColor
             ' The highlight is applied after Build_Current_Row because the old labels were
             ' disposed by Destroy_Current_Row. Index refers to the rebuilt row.

@@ -112,7 +112,8 @@ Partial Public Class MainForm
 				BottomRow = Table.Top + (2 * CellHeight)
 				Build_Current_Row(Table.Left, BottomRow)
 
-				'displays the cell as selected
+				'displays the cell as selected (Re_Display selects CurrentCell, so it follows the cell too)
+				CurrentCell = Index
 				CurrentLabel(Index).BackColor = RightCellSelectedColor
 				CurrentLabel(Index).ForeColor = RightCellSelectedFontColor
 				Re_Display()

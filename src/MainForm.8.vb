@@ -454,7 +454,7 @@ Partial Public Class MainForm
             ' the message is "Insufficient Data", otherwise "Contact Prof. Supv.". For example,
             ' left 3K = 100 with 2K state False gives "Insufficient Data". A False state with no
             ' value of 100 still prints the average.
-            If Current(CurrentLeft2K) = 100 Or Current(CurrentLeft3K) = 100 Or Current(CurrentLeft4K) = 100 Then
+            If Current(CurrentLeft2KData) = 100 Or Current(CurrentLeft3KData) = 100 Or Current(CurrentLeft4KData) = 100 Then
                 If CurrentLeft2KDataState = False Or CurrentLeft3KDataState = False Or CurrentLeft4KDataState = False Then
                     AverageHearingLabel(AverageHLLeft).Text = "Insufficient Data"
                 Else
@@ -466,7 +466,7 @@ Partial Public Class MainForm
                 PrintCell(AverageHLLeftData, Convert.ToInt16(AverageHL(AverageHLLeft)), AverageHearingLabel(AverageHLLeft))
             End If
             ' Same rule for the right ear.
-            If Current(CurrentRight2K) = 100 Or Current(CurrentRight3K) = 100 Or Current(CurrentRight4K) = 100 Then
+            If Current(CurrentRight2KData) = 100 Or Current(CurrentRight3KData) = 100 Or Current(CurrentRight4KData) = 100 Then
                 If CurrentRight2KDataState = False Or CurrentRight3KDataState = False Or CurrentRight4KDataState = False Then
                     AverageHearingLabel(AverageHLRight).Text = "Insufficient Data"
                 Else

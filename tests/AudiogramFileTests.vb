@@ -34,6 +34,8 @@ Public Class AudiogramFileTests
         Main.CurrentRightContextMenuOpenAudiogram.PerformClick()
         ' The right 1 kHz is one cell now: right 500 Hz to 8 kHz are cells 9 to 15.
         Assert.Equal({"5", "10", "15", "NR", "25", "", "35"}, Enumerable.Range(9, 7).Select(Function(i) CurrentCell(Main, i).Text))
+        Assert.Equal(Color.FromArgb(255, 0, 0), CurrentCell(Main, 15).BackColor)
+        Assert.Equal("8k", Main.Frequency_TextBox.Text)
         Assert.False(MainForm.CurrentRight6KDataState)
         Assert.Equal(Path, GetField(Main, "RightCurrentFilename"))
     End Sub

@@ -22,6 +22,7 @@ Module TestHelpers
 
     ''' <summary>Disposes the windows earlier tests left open (Dispose, unlike Close, does not raise Closing).</summary>
     Sub DisposeOpenForms()
+        If Answerer IsNot Nothing Then Answerer.Stop()
         For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             Open.Dispose()
         Next
@@ -48,6 +49,11 @@ Module TestHelpers
         CallPrivate(main, "Current_MouseClick", CurrentCell(main, index), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
     End Sub
 
+    ''' <summary>Clicks a control that has no PerformClick (a label), raising its Click event.</summary>
+    Sub RaiseClick(ByVal target As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Right-clicks a control that carries a context menu: the menu's source becomes the control and its Popup runs.</summary>
     Sub OpenMenuOn(ByVal menu As ContextMenu, ByVal target As Control)
         GetType(ContextMenu).GetField("src_control", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(menu, target)
@@ -69,10 +75,15 @@ Module TestHelpers
         Return Seen
     End Function
 
+    ''' <summary>The one timer that answers message boxes; a new answer replaces the last.</summary>
+    Private Answerer As Timer
+
     ''' <summary>Answers every message box that opens with the button named; returns the messages shown.</summary>
     Function AnswerMessages(ByVal button As String) As List(Of String)
         Dim Seen As New List(Of String)
+        If Answerer IsNot Nothing Then Answerer.Stop()
         Dim Poll As New Timer With {.Interval = 100}
+        Answerer = Poll
         AddHandler Poll.Tick, Sub()
                                   Dim Box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
                                   If Box Is Nothing Then Exit Sub
