@@ -41,10 +41,12 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub ViewOshaChartsOpensTheChartsFromTheDatFiles()
+    Public Sub BothChartsMenuItemsOpenTheChartsFromTheDatFiles()
         Dim Main As MainForm = StartMainForm()
+        Main.Menu_Help_AgeCorrectionCharts.PerformClick()
         Main.Menu_View_OSHAAgeCorrectionCharts.PerformClick()
-        Dim Chart As Charts = Application.OpenForms.OfType(Of Charts)().Single()
+        Assert.Equal(2, Application.OpenForms.OfType(Of Charts)().Count())
+        Dim Chart As Charts = Application.OpenForms.OfType(Of Charts)().Last()
         Dim Male As Label(,) = CType(GetField(Chart, "Box"), Label(,))
         Dim Female As Label(,) = CType(GetField(Chart, "BoxF"), Label(,))
         Assert.Equal({"60", "13", "23", "33"}, Enumerable.Range(1, 4).Select(Function(c) Male(c, 41).Text))
