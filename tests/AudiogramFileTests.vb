@@ -40,4 +40,101 @@ Public Class AudiogramFileTests
         Assert.Equal(Path, GetField(Main, "RightCurrentFilename"))
     End Sub
 
+    Private Function OpenAudiogram(ByVal main As MainForm, ByVal menu As ContextMenu, ByVal item As MenuItem, ByVal cell As Control, ByVal contents As String, Optional ByVal name As String = "test.agm") As List(Of String)
+        Dim Path As String = IO.Path.GetFullPath(name)
+        File.WriteAllText(Path, contents)
+        Dim Seen As List(Of String) = AnswerMessages("OK")
+        OpenMenuOn(menu, cell)
+        WhenShown(Sub(dialog) ChooseFile(dialog, Path, 2))
+        item.PerformClick()
+        Return Seen
+    End Function
+
+    <Fact>
+    Public Sub CurrentSaveAudiogramIsRefusedWhileSplitAndWritesWhatOpenRead()
+        Dim Main As MainForm = StartMainForm()
+        Dim Seen As List(Of String) = AnswerMessages("OK")
+        OpenMenuOn(Main.CurrentLeftContextMenu, CurrentCell(Main, 1))
+        Main.CurrentLeftContextMenuSaveAudiogram.PerformClick()
+        Assert.Equal({"Please select a 1kHz threshold before saving to file"}, Seen)
+        OpenAudiogram(Main, Main.CurrentLeftContextMenu, Main.CurrentLeftContextMenuOpenAudiogram, CurrentCell(Main, 1), "10,NR,,-10,90,45,NR" & vbCrLf)
+        Assert.Equal({"10", "NR", "", "-10", "90", "45", "NR"}, Enumerable.Range(1, 7).Select(Function(i) CurrentCell(Main, i).Text))
+        Dim Saved As String = IO.Path.GetFullPath("saved.agm")
+        File.Delete(Saved)
+        WhenShown(Sub(dialog) ChooseFile(dialog, Saved))
+        Main.CurrentLeftContextMenuSaveAudiogram.PerformClick()
+        Assert.Equal("10,NR,,-10,90,45,NR" & Environment.NewLine, File.ReadAllText(Saved))
+    End Sub
+
+    <Fact>
+    Public Sub OpenAudiogramRefusesAnotherEndingAndMalformedFilesAndChangesNothing()
+        Dim Main As MainForm = StartMainForm()
+        ClickCell(Main, 1)
+        Main.Save_Button.PerformClick()
+        Dim Open As Func(Of String, String, List(Of String)) = Function(contents, name) OpenAudiogram(Main, Main.CurrentLeftContextMenu, Main.CurrentLeftContextMenuOpenAudiogram, CurrentCell(Main, 1), contents, name)
+        Assert.Equal({"Unexpected file format"}, Open("1,2,3,4,5,6,7", "audiogram.txt"))
+        Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,20", "short.agm"))
+        Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,XX,20,25,30,35", "text.agm"))
+        Assert.Equal("30", CurrentCell(Main, 1).Text)
+        Assert.True(CBool(GetField(Main, "SplitLeft")))
+    End Sub
+
+    <Fact>
+    Public Sub ReadersTakeNRAndEmptyFieldsWithOrWithoutTheLineBreak()
+        Dim Main As MainForm = StartMainForm()
+        ' Right current: an empty last field with the line break, then NR without one.
+        OpenAudiogram(Main, Main.CurrentRightContextMenu, Main.CurrentRightContextMenuOpenAudiogram, CurrentCell(Main, 9), "5,10,15,20,25,30," & vbCrLf)
+        Assert.False(MainForm.CurrentRight8KDataState)
+        Assert.Equal("", CurrentCell(Main, 15).Text)
+        OpenAudiogram(Main, Main.CurrentRightContextMenu, Main.CurrentRightContextMenuOpenAudiogram, CurrentCell(Main, 9), "5,10,15,20,25,30,NR")
+        Assert.Equal("NR", CurrentCell(Main, 15).Text)
+        ' Left and right baseline: NR with the line break, and an empty field.
+        Main.Menu_View_Baseline.PerformClick()
+        Dim Baseline As Label() = CType(GetField(Main, "BaselineLabel"), Label())
+        OpenAudiogram(Main, Main.BaselineLeftContextMenu, Main.BaselineLeftContextMenuOpenAudiogram, Baseline(1), "10,,15,20,25,30,NR" & vbCrLf)
+        OpenAudiogram(Main, Main.BaselineRightContextMenu, Main.BaselineRightContextMenuOpenAudiogram, Baseline(8), "0,5,,NR,10,15,20" & vbCrLf)
+        Assert.Equal({"10", "", "15", "20", "25", "30", "NR", "0", "5", "", "NR", "10", "15", "20"}, Enumerable.Range(1, 14).Select(Function(i) Baseline(i).Text))
+        Assert.False(MainForm.BaselineLeft1KDataState Or MainForm.BaselineRight2KDataState)
+        Assert.Equal(100, MainForm.Baseline(7))
+    End Sub
+
+    <Fact>
+    Public Sub ClearFrequencyAndClearAudiogramOnTheRightEar()
+        Dim Main As MainForm = StartMainForm()
+        OpenAudiogram(Main, Main.CurrentRightContextMenu, Main.CurrentRightContextMenuOpenAudiogram, CurrentCell(Main, 9), "5,10,15,20,25,30,35")
+        ' The right 1 kHz is one cell now: right 500 Hz to 8 kHz are cells 9 to 15.
+        OpenMenuOn(Main.CurrentRightContextMenu, CurrentCell(Main, 11))
+        Main.CurrentRightContextMenuClearFrequency.PerformClick()
+        Assert.False(MainForm.CurrentRight2KDataState)
+        Assert.Equal({"5", "10", "", "20"}, Enumerable.Range(9, 4).Select(Function(i) CurrentCell(Main, i).Text))
+        OpenMenuOn(Main.CurrentRightContextMenu, CurrentCell(Main, 9))
+        Main.CurrentRightContextMenuClearAudiogram.PerformClick()
+        Assert.False(MainForm.CurrentRight500DataState Or MainForm.CurrentRight8KDataState)
+        Assert.True(CBool(GetField(Main, "SplitRight")))
+        Assert.All(Enumerable.Range(9, 8), Sub(i) Assert.Equal("", CurrentCell(Main, i).Text))
+    End Sub
+
+    <Fact>
+    Public Sub BaselineEditStepsBy5FromMinus10AndStoresNRAtTheTop()
+        Dim Main As MainForm = StartMainForm()
+        Main.Menu_View_Baseline.PerformClick()
+        Dim Cell As Label = CType(GetField(Main, "BaselineLabel"), Label())(3)
+        OpenMenuOn(Main.BaselineLeftContextMenu, Cell)
+        Main.BaselineLeftContextMenuEdit.PerformClick()
+        Main.UpButton.PerformClick()
+        Assert.Equal("-10", Cell.Text)
+        Main.UpButton.PerformClick()
+        Assert.Equal("-5", Cell.Text)
+        MainForm.Baseline(3) = 85
+        Main.UpButton.PerformClick()
+        Assert.Equal("NR", Cell.Text)
+        Assert.Equal(100, MainForm.Baseline(3))
+        Main.DownButton.PerformClick()
+        Assert.Equal("90", Cell.Text)
+        MainForm.Baseline(3) = -10
+        Main.DownButton.PerformClick()
+        Assert.False(MainForm.BaselineLeft2KDataState)
+        Assert.Equal("", Cell.Text)
+    End Sub
+
 End Class

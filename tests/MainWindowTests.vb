@@ -8,7 +8,7 @@ Public Class MainWindowTests
         Dim Folder As String = Nothing
         DisposeOpenForms()
         Dim Program As Process = StartProgram("GettingStarted=False" & vbCrLf & "HLStep=10" & vbCrLf, Folder)
-        CloseWindow(MainForm.TitleString)
+        CloseWindow(WaitForWindow(MainForm.TitleString))
         Assert.True(Program.WaitForExit(20000))
         Assert.Equal(0, Program.ExitCode)
         ' Rewritten by Config.Store (Exit_Point's work): its own line ends, the values as read.
@@ -73,6 +73,29 @@ Public Class MainWindowTests
         Assert.False(MaxOut.Visible)
         Assert.Equal(Color.Maroon, Main.Tone_Button.BackColor)
         Assert.False(Main.Timer1.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub FileExitAsksToSaveAnEditedCaseThenWritesTheConfigAndEnds()
+        Dim Folder As String = Nothing
+        DisposeOpenForms()
+        Dim Program As Process = StartProgram("GettingStarted=False" & vbCrLf & "HLStep=10" & vbCrLf, Folder)
+        Dim Main As IntPtr = WaitForWindow(MainForm.TitleString)
+        ' Space presses the focused + button, which edits the case; then File > Exit.
+        SendKey(Main, "space")
+        SendKey(Main, "f", alt:=True)
+        SendKey(Main, "x")
+        ' The save question, not answered Yes.
+        CloseWindow(WaitForWindow(MainForm.TitleString))
+        Assert.True(Program.WaitForExit(20000))
+        Assert.Equal("GettingStarted=False" & Environment.NewLine & "HLStep=10" & Environment.NewLine, File.ReadAllText(Path.Combine(Folder, "TELROMEX.cfg")))
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensItsWindow()
+        Dim Main As MainForm = StartMainForm()
+        Main.Menu_Help_TELROMEXHelp.PerformClick()
+        Assert.True(Application.OpenForms.OfType(Of Help)().Single().Visible)
     End Sub
 
 End Class

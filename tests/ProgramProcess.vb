@@ -15,6 +15,9 @@ Module ProgramProcess
     Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Integer) As IntPtr
     Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal propagate As Integer, ByVal mask As IntPtr, <MarshalAs(UnmanagedType.LPArray)> ByVal xevent As Long()) As Integer
     Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
+    Private Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    Private Declare Function XStringToKeysym Lib "libX11.so.6" (ByVal name As String) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
 
     ''' <summary>The test host's own windows, there before the program starts.</summary>
     Private Earlier As New List(Of IntPtr)
@@ -38,29 +41,61 @@ Module ProgramProcess
         Return Process.Start(Start)
     End Function
 
-    ''' <summary>Sends WM_DELETE_WINDOW to the top-level window with this title once it shows, as a window's close box does.</summary>
-    Sub CloseWindow(ByVal title As String)
+    ''' <summary>Waits for a new top-level window with this title (the program's, not one seen before).</summary>
+    Function WaitForWindow(ByVal title As String) As IntPtr
         Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
         Try
-            Dim Window As IntPtr = IntPtr.Zero
             For Wait As Integer = 1 To 100
-                Window = TopWindows(Display, title).Except(Earlier).FirstOrDefault()
-                If Window <> IntPtr.Zero Then Exit For
+                Dim Window As IntPtr = TopWindows(Display, title).Except(Earlier).FirstOrDefault()
+                If Window <> IntPtr.Zero Then
+                    Earlier.Add(Window)
+                    Threading.Thread.Sleep(3000)
+                    Return Window
+                End If
                 Threading.Thread.Sleep(200)
             Next
-            Assert.NotEqual(IntPtr.Zero, Window)
-            Threading.Thread.Sleep(1000)
-            ' An XClientMessageEvent: type, serial, send_event, display, window, message_type, format, data.
-            Dim Message(23) As Long
-            Message(0) = 33
-            Message(4) = Window.ToInt64()
-            Message(5) = XInternAtom(Display, "WM_PROTOCOLS", 0).ToInt64()
-            Message(6) = 32
-            Message(7) = XInternAtom(Display, "WM_DELETE_WINDOW", 0).ToInt64()
-            XSendEvent(Display, Window, 0, IntPtr.Zero, Message)
         Finally
             XCloseDisplay(Display)
         End Try
+        Throw New TimeoutException("No window " & title)
+    End Function
+
+    ''' <summary>Sends WM_DELETE_WINDOW, as a window's close box does.</summary>
+    Sub CloseWindow(ByVal window As IntPtr)
+        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        ' An XClientMessageEvent: type, serial, send_event, display, window, message_type, format, data.
+        Dim Message(23) As Long
+        Message(0) = 33
+        Message(4) = window.ToInt64()
+        Message(5) = XInternAtom(Display, "WM_PROTOCOLS", 0).ToInt64()
+        Message(6) = 32
+        Message(7) = XInternAtom(Display, "WM_DELETE_WINDOW", 0).ToInt64()
+        XSendEvent(Display, window, 0, IntPtr.Zero, Message)
+        XCloseDisplay(Display)
+    End Sub
+
+    ''' <summary>Presses and releases a key (an X keysym name such as "space" or "f"), with Alt if asked, in the window.</summary>
+    Sub SendKey(ByVal window As IntPtr, ByVal key As String, Optional ByVal alt As Boolean = False)
+        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(Display, window, 2, IntPtr.Zero)
+        ' XKeyEvents (type, serial, send_event, display, window, root, subwindow, time, x y, x_root y_root,
+        ' state keycode, same_screen): Alt_L down, the key down and up with Alt's state, Alt_L up.
+        Dim Keys As New List(Of Tuple(Of Long, String, Long))
+        If alt Then Keys.Add(Tuple.Create(2L, "Alt_L", 0L))
+        Keys.Add(Tuple.Create(2L, key, If(alt, 8L, 0L)))
+        Keys.Add(Tuple.Create(3L, key, If(alt, 8L, 0L)))
+        If alt Then Keys.Add(Tuple.Create(3L, "Alt_L", 8L))
+        For Each Stroke As Tuple(Of Long, String, Long) In Keys
+            Dim Press(23) As Long
+            Press(0) = Stroke.Item1
+            Press(4) = window.ToInt64()
+            Press(5) = XDefaultRootWindow(Display).ToInt64()
+            Press(10) = Stroke.Item3 Or (CLng(XKeysymToKeycode(Display, XStringToKeysym(Stroke.Item2))) << 32)
+            Press(11) = 1
+            XSendEvent(Display, window, 0, IntPtr.Zero, Press)
+        Next
+        XCloseDisplay(Display)
+        Threading.Thread.Sleep(500)
     End Sub
 
     ''' <summary>The top-level windows, or those with the given title.</summary>

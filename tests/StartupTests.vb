@@ -28,6 +28,13 @@ Public Class StartupTests
         Prefs.Step10RadioButton.Checked = True
         Prefs.OKButton.PerformClick()
         Assert.Equal("-10", Main.DecreaseLevelButton.Text)
+        ' Cancel turns SaveSettings off, so OnSaveSettings keeps the step.
+        Main.Menu_Settings_Preferences.PerformClick()
+        Prefs = Application.OpenForms.OfType(Of Settings)().Single()
+        Assert.True(Prefs.Step10RadioButton.Checked)
+        Prefs.Step5RadioButton.Checked = True
+        Prefs.SettingsCancelButton.PerformClick()
+        Assert.Equal(10, MainForm.DecreaseLevelIncrement)
         ' What File > Exit does before it ends the process.
         CallPrivate(Main, "WriteconfigValues")
         Config.Store()

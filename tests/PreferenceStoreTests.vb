@@ -1,0 +1,22 @@
+Imports System.IO
+
+Public Class PreferenceStoreTests
+
+    <Fact>
+    Public Sub PreferencesRoundTripThroughTheirFile()
+        Dim Path As String = IO.Path.GetFullPath("prefs.dat")
+        Dim Calibrated As New Date(2026, 12, 15, 8, 30, 0)
+        UserPreferences.FetchPreferences(Path & ".none")
+        UserPreferences.SavePreference("Examiner", "J. Smith", True)
+        UserPreferences.SavePreference("Booth", 3, True)
+        UserPreferences.SavePreference("Calibrated", Calibrated, True)
+        UserPreferences.SavePreference("Session only", "x", False)
+        UserPreferences.SavePreferences(Path)
+        UserPreferences.FetchPreferences(Path)
+        Assert.Equal("J. Smith", UserPreferences.GetPreference("examiner", ""))
+        Assert.Equal(3, UserPreferences.GetPreference("Booth", 0))
+        Assert.Equal(Calibrated, UserPreferences.GetPreference("Calibrated", Date.MinValue))
+        Assert.Equal("none", UserPreferences.GetPreference("Session only", "none"))
+    End Sub
+
+End Class
