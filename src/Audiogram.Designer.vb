@@ -201,7 +201,6 @@ Partial Class Audiogram
         '
         'Audiogram
         '
-        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(632, 453)
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel3, Me.Panel4})
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
