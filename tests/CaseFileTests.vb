@@ -74,6 +74,18 @@ Public Class CaseFileTests
         Assert.Equal(0, Gray())
         Graph.RightBaselineCheckBox.Checked = True
         Assert.True(Gray() > 0)
+        ' File > Export As Image writes the charts. Edit > Copy To Clipboard captures them too, but Mono's
+        ' clipboard takes no image, so only the capture is checked (it runs without an error).
+        Application.DoEvents()
+        Dim Path As String = IO.Path.GetFullPath("graph.bmp")
+        File.Delete(Path)
+        WhenShown(Sub(dialog) ChooseFile(dialog, Path, 2))
+        Graph.MenuFileExport.PerformClick()
+        Using Shot As New Bitmap(Path)
+            Assert.Equal(Imaging.ImageFormat.Bmp, Shot.RawFormat)
+            Assert.True(Pixels(Shot, Color.Blue) > 0)
+        End Using
+        Graph.MenuEditCopyToClipboard.PerformClick()
         Graph.MenuFileExit.PerformClick()
         Assert.True(Graph.IsDisposed)
     End Sub

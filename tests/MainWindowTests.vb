@@ -98,4 +98,20 @@ Public Class MainWindowTests
         Assert.True(Application.OpenForms.OfType(Of Help)().Single().Visible)
     End Sub
 
+    <Fact>
+    Public Sub FileExportWritesTheScreenUnderTheWindowAsTheChosenImageType()
+        Dim Main As MainForm = StartMainForm()
+        Application.DoEvents()
+        Dim Path As String = IO.Path.GetFullPath("window.png")
+        File.Delete(Path)
+        WhenShown(Sub(dialog) ChooseFile(dialog, Path, 5))
+        Main.Menu_File_Export.PerformClick()
+        Using Shot As New Bitmap(Path)
+            Assert.Equal(Imaging.ImageFormat.Png, Shot.RawFormat)
+            Assert.Equal(Main.Size, Shot.Size)
+            ' The level display's colour is on the screen the export copied.
+            Assert.Contains(Enumerable.Range(0, Shot.Width \ 4).SelectMany(Function(x) Enumerable.Range(0, 200).Select(Function(y) Shot.GetPixel(x * 4, y).ToArgb())), Function(c) c = Main.Level_Label.BackColor.ToArgb())
+        End Using
+    End Sub
+
 End Class
