@@ -95,19 +95,19 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub Add_5_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Add_5_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles IncreaseLevelButton.MouseDown
         IncreaseLevelButton.BackColor = IncreaseLevelButtonDownColor
     End Sub
 
-    Private Sub Add_5_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Add_5_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles IncreaseLevelButton.MouseUp
         IncreaseLevelButton.BackColor = IncreaseLevelButtonUpColor
     End Sub
 
-    Private Sub Subtract_5_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Subtract_5_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DecreaseLevelButton.MouseDown
         DecreaseLevelButton.BackColor = DecreaseLevelButtonDownColor
     End Sub
 
-    Private Sub Subtract_5_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Subtract_5_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DecreaseLevelButton.MouseUp
         DecreaseLevelButton.BackColor = DecreaseLevelButtonUpColor
     End Sub
 
@@ -262,19 +262,19 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub Yes_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Yes_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Yes_Button.MouseDown
         Yes_Button.BackColor = YesButtonDownColor
     End Sub
 
-    Private Sub Yes_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Yes_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Yes_Button.MouseUp
         Yes_Button.BackColor = YesButtonUpColor
     End Sub
 
-    Private Sub No_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub No_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles No_Button.MouseDown
         No_Button.BackColor = NoButtonDownColor
     End Sub
 
-    Private Sub No_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub No_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles No_Button.MouseUp
         No_Button.BackColor = NoButtonUpColor
     End Sub
 

@@ -463,7 +463,7 @@ Partial Public Class MainForm
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Table, Me.dB_Level_Label, Me.Level_Label, Me.IncreaseLevelButton, Me.DecreaseLevelButton, Me.Frequency_Label, Me.Frequency_TextBox, Me.Tone_Button, Me.Yes_Button, Me.No_Button, Me.Save_Button})
         Me.Menu = Me.MainMenu1
         Me.Name = "MainForm"
-        Me.Size = New System.Drawing.Size(1024, 768)
+        Me.Size = New System.Drawing.Size(1024, 800)
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = TitleString
         Me.ResumeLayout(False)
