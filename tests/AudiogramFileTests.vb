@@ -1,5 +1,6 @@
 Imports System.IO
 
+''' <summary>The .agm audiogram files: the current and baseline context menus' Open, Save, Clear and Edit.</summary>
 Public Class AudiogramFileTests
 
     <Fact>

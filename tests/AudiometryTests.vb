@@ -69,7 +69,7 @@ Public Class AudiometryTests
         Assert.Equal(5, Tally(1, 9))
         ' A Yes to "Reinstruct patient?" starts the tally again.
         Main.Yes_Button.PerformClick()
-        Dim Again As List(Of String) = AnswerMessages("Yes")
+        AnswerMessages("Yes")
         Main.Yes_Button.PerformClick()
         Assert.Equal(0, CType(GetField(Main, "TallyTable"), Short(,))(1, 9))
         Assert.Equal("", CType(GetField(Main, "TallyTableNoLabel"), Label())(9).Text)

@@ -32,10 +32,6 @@ Module TestHelpers
         Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).GetValue(target)
     End Function
 
-    Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
-        target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).SetValue(target, value)
-    End Sub
-
     Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Function
@@ -60,20 +56,17 @@ Module TestHelpers
         GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Runs act on the next modal window once it shows; the returned list gathers the texts of the windows answered.</summary>
-    Function WhenShown(ByVal act As Action(Of Form)) As List(Of String)
-        Dim Seen As New List(Of String)
+    ''' <summary>Runs act on the next modal window once it shows.</summary>
+    Sub WhenShown(ByVal act As Action(Of Form))
         Dim Poll As New Timer With {.Interval = 100}
         AddHandler Poll.Tick, Sub()
                                   Dim Modal As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
                                   If Modal Is Nothing Then Exit Sub
                                   Poll.Stop()
-                                  Seen.Add(DialogText(Modal))
                                   act(Modal)
                               End Sub
         Poll.Start()
-        Return Seen
-    End Function
+    End Sub
 
     ''' <summary>The one timer that answers message boxes; a new answer replaces the last.</summary>
     Private Answerer As Timer
