@@ -63,8 +63,9 @@ Partial Public Class MainForm
         If ViewGettingStarted = True Then
 
             ' The main form stays disabled while Getting Started is open. The Closing handler
-            ' registered below gets the chance to react when the dialog goes away.
-            Me.Enabled = False
+            ' registered below gets the chance to react when the dialog goes away. It is disabled
+            ' once shown: under Mono a form disabled before it is first shown takes no input again.
+            AddHandler Me.Shown, Sub() Me.Enabled = False
             Dim Getting As New GettingStarted()
 
             ' Register a delegate to handle closing of the dialog.

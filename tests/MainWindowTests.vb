@@ -92,6 +92,23 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AfterGettingStartedContinuesTheMainWindowTakesClicksAndMenus()
+        Dim Folder As String = Nothing
+        DisposeOpenForms()
+        Dim Program As Process = StartProgram("GettingStarted=True" & vbCrLf & "HLStep=5" & vbCrLf, Folder)
+        Dim Main As IntPtr = WaitForWindow(MainForm.TitleString)
+        ' Continue, then the + button (which edits the case), File and its Exit.
+        ClickAt(WaitForWindow(MainForm.TitleString & " - Getting Started"), 480, 527)
+        ClickAt(Main, 185, 65)
+        ClickAt(Main, 14, 10)
+        ClickAt(Main, 27, 117)
+        ' The save question, not answered Yes.
+        CloseWindow(WaitForWindow(MainForm.TitleString))
+        Assert.True(Program.WaitForExit(20000))
+        Assert.Equal("GettingStarted=True" & Environment.NewLine & "HLStep=5" & Environment.NewLine, File.ReadAllText(Path.Combine(Folder, "TELROMEX.cfg")))
+    End Sub
+
+    <Fact>
     Public Sub HelpOpensItsWindow()
         Dim Main As MainForm = StartMainForm()
         Main.Menu_Help_TELROMEXHelp.PerformClick()

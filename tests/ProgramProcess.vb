@@ -18,6 +18,9 @@ Module ProgramProcess
     Private Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
     Private Declare Function XStringToKeysym Lib "libX11.so.6" (ByVal name As String) As IntPtr
     Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
+    Private Declare Function XTranslateCoordinates Lib "libX11.so.6" (ByVal display As IntPtr, ByVal source As IntPtr, ByVal target As IntPtr, ByVal x As Integer, ByVal y As Integer, ByRef targetX As Integer, ByRef targetY As Integer, ByRef child As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal button As Integer, ByVal press As Integer, ByVal delay As IntPtr) As Integer
 
     ''' <summary>The test host's own windows, there before the program starts.</summary>
     Private Earlier As New List(Of IntPtr)
@@ -96,6 +99,18 @@ Module ProgramProcess
         Next
         XCloseDisplay(Display)
         Threading.Thread.Sleep(500)
+    End Sub
+
+    ''' <summary>Moves the pointer to a point of the window and clicks the left button there, as the X server's own input.</summary>
+    Sub ClickAt(ByVal window As IntPtr, ByVal x As Integer, ByVal y As Integer)
+        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim RootX, RootY As Integer
+        XTranslateCoordinates(Display, window, XDefaultRootWindow(Display), x, y, RootX, RootY, IntPtr.Zero)
+        XTestFakeMotionEvent(Display, -1, RootX, RootY, IntPtr.Zero)
+        XTestFakeButtonEvent(Display, 1, 1, IntPtr.Zero)
+        XTestFakeButtonEvent(Display, 1, 0, New IntPtr(100))
+        XCloseDisplay(Display)
+        Threading.Thread.Sleep(1000)
     End Sub
 
     ''' <summary>The top-level windows, or those with the given title.</summary>
