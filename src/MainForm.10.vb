@@ -253,6 +253,8 @@ Partial Public Class MainForm
         ' The old row is destroyed above before this row is built, so only one current row exists
         ' at a time.
         Build_Current_Row(Table.Left, CShort(BottomRow))
+        ' The rebuilt row splits 1 kHz again, so the old cell index would point at another frequency.
+        CurrentCell = 0
         Re_Display()
 
     End Sub

@@ -191,6 +191,7 @@ Partial Public Class MainForm
                 RightCurrentModificationState = False
                 RightBaselineFilename = FileName
                 RightBaselineToolTipMessage = "Right =" & RightBaselineFilename
+                CaseEdited = True
                 Re_Calculate()
                 Re_Display()
             End If
@@ -214,7 +215,7 @@ Partial Public Class MainForm
     Private Sub Menu_File_Export_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_File_Export.Click
         ' The screen is captured before the save dialog opens, so the dialog never appears in the
         ' exported image.
-        Dim SourceRectangle As Rectangle = New Rectangle(Me.Left, Me.Top, Me.Width, Me.Height) ' Gets dimensions of a region
+        Dim SourceRectangle As Rectangle = Me.ClientRectangle ' Gets dimensions of a region, in the form's own coordinates
         Dim DestinationRectangle As Rectangle = Me.RectangleToScreen(SourceRectangle) ' sets a destination rectangle with right coordinates in relation to the screen
         Dim SourceImage As Bitmap = GetScreen(DestinationRectangle.X, DestinationRectangle.Y, DestinationRectangle.Width, DestinationRectangle.Height) ' creates the bitmap
         Dim SaveFileDialog1 As New SaveFileDialog
@@ -335,6 +336,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub CurrentLeftContextMenuClearAudiogram_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurrentLeftContextMenuClearAudiogram.Click
+        ' The rebuilt row splits 1 kHz again, so the old cell index would point at another frequency.
+        CurrentCell = 0
         Clear_Left_Audiogram()
     End Sub
 
@@ -380,6 +383,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub CurrentRightContextMenuClearAudiogram_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurrentRightContextMenuClearAudiogram.Click
+        ' The rebuilt row splits 1 kHz again, so the old cell index would point at another frequency.
+        CurrentCell = 0
         Clear_Right_Audiogram()
     End Sub
 

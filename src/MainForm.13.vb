@@ -43,12 +43,13 @@ Partial Public Class MainForm
 			' LoopIndex runs from 7 to 13, so LoopIndex - 7 walks fields 0 to 6 and LoopIndex + 1
 			' lands on the right-ear slots 8 to 14 of Current.
 			For LoopIndex = LineNumberValue To LineNumberValue + LineNumberValue - 1
+				If ErrorInDataFile = False Then Exit For
 				Try
 					TempLineNumberValue = Short.Parse(AuditoryStrings(LoopIndex - LineNumberValue))
 				Catch temp
 					' Short.Parse accepts trailing whitespace, including CR and LF, so a number in
 					' the last field still parses. Only "NR" or an empty field that carries the
-					' line break from WriteLine needs its own match here.
+					' line break (CR LF) that the writer ends the record with needs its own match here.
 					If AuditoryStrings(LoopIndex - LineNumberValue) <> "NR" And AuditoryStrings(LoopIndex - LineNumberValue) <> "NR" & vbCrLf And AuditoryStrings(LoopIndex - LineNumberValue) <> "" And AuditoryStrings(LoopIndex - LineNumberValue) <> vbCrLf Then
 						ErrorInDataFile = False
 						Exit For
@@ -434,10 +435,10 @@ Partial Public Class MainForm
 			' UnauthorizedAccessException derives from SystemException, so its Catch has to come
 			' first to get message016.
 			Try
-				' WriteLine ends the record with a line break, which the loader accepts on the
-				' last field.
+				' The record ends with CR LF on every system, the line break the loader accepts on
+				' the last field.
 				myStream = New StreamWriter(MySaveFileDialog.FileName)
-				myStream.WriteLine(DataString)
+				myStream.Write(DataString & vbCrLf)
 				myStream.Close()
 			Catch temp
 				MessageBox.Show(message016)

@@ -392,7 +392,7 @@ Partial Public Class MainForm
 
         Try
             myStream = New StreamWriter(MySaveFileDialog.FileName)
-            myStream.WriteLine(DataString)
+            myStream.Write(DataString & vbCrLf)
             myStream.Close()
         Catch ex As UnauthorizedAccessException
             MessageBox.Show(message016)

@@ -339,6 +339,7 @@ Partial Public Class MainForm
 			Menu_View_AverageHearingLevel.Enabled = False
 			Menu_View_AgeCorrectedSTS.Enabled = False
 			Menu_View_STS.Checked = False
+			Menu_View_AverageHearingLevel.Checked = False
 			Menu_View_AgeCorrectedSTS.Checked = False
 		Else
 			Menu_View_AgeCorrectedShift.Checked = True

@@ -20,7 +20,7 @@ Public Class AudiogramFileTests
         Main.Menu_View_Baseline.PerformClick()
         WhenShown(Sub(dialog) ChooseFile(dialog, Path))
         Main.BaselineRightContextMenuSaveAudiogram.PerformClick()
-        Assert.Equal("10,NR,,-10,90,45,50" & Environment.NewLine, File.ReadAllText(Path))
+        Assert.Equal("10,NR,,-10,90,45,50" & vbCrLf, File.ReadAllText(Path))
         Assert.Equal(Path, GetField(Main, "RightBaselineFilename"))
     End Sub
 
@@ -64,7 +64,8 @@ Public Class AudiogramFileTests
         File.Delete(Saved)
         WhenShown(Sub(dialog) ChooseFile(dialog, Saved))
         Main.CurrentLeftContextMenuSaveAudiogram.PerformClick()
-        Assert.Equal("10,NR,,-10,90,45,NR" & Environment.NewLine, File.ReadAllText(Saved))
+        ' CR LF on every system: the readers take a last NR or empty field only bare or with CR LF.
+        Assert.Equal("10,NR,,-10,90,45,NR" & vbCrLf, File.ReadAllText(Saved))
     End Sub
 
     <Fact>
@@ -76,6 +77,7 @@ Public Class AudiogramFileTests
         Assert.Equal({"Unexpected file format"}, Open("1,2,3,4,5,6,7", "audiogram.txt"))
         Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,20", "short.agm"))
         Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,XX,20,25,30,35", "text.agm"))
+        Assert.Equal({"Error- Invalid/Corrupt data file"}, OpenAudiogram(Main, Main.CurrentRightContextMenu, Main.CurrentRightContextMenuOpenAudiogram, CurrentCell(Main, 9), "10,15,20", "short.agm"))
         Assert.Equal("30", CurrentCell(Main, 1).Text)
         Assert.True(CBool(GetField(Main, "SplitLeft")))
     End Sub
@@ -93,7 +95,9 @@ Public Class AudiogramFileTests
         Main.Menu_View_Baseline.PerformClick()
         Dim Baseline As Label() = CType(GetField(Main, "BaselineLabel"), Label())
         OpenAudiogram(Main, Main.BaselineLeftContextMenu, Main.BaselineLeftContextMenuOpenAudiogram, Baseline(1), "10,,15,20,25,30,NR" & vbCrLf)
+        MainForm.CaseEdited = False
         OpenAudiogram(Main, Main.BaselineRightContextMenu, Main.BaselineRightContextMenuOpenAudiogram, Baseline(8), "0,5,,NR,10,15,20" & vbCrLf)
+        Assert.True(Main.Menu_File_Save.Enabled)
         Assert.Equal({"10", "", "15", "20", "25", "30", "NR", "0", "5", "", "NR", "10", "15", "20"}, Enumerable.Range(1, 14).Select(Function(i) Baseline(i).Text))
         Assert.False(MainForm.BaselineLeft1KDataState Or MainForm.BaselineRight2KDataState)
         Assert.Equal(100, MainForm.Baseline(7))
@@ -108,11 +112,16 @@ Public Class AudiogramFileTests
         Main.CurrentRightContextMenuClearFrequency.PerformClick()
         Assert.False(MainForm.CurrentRight2KDataState)
         Assert.Equal({"5", "10", "", "20"}, Enumerable.Range(9, 4).Select(Function(i) CurrentCell(Main, i).Text))
+        ' Right 6 kHz selected; the cleared row is split again, where cell 14 is 4 kHz.
+        ClickCell(Main, 14)
         OpenMenuOn(Main.CurrentRightContextMenu, CurrentCell(Main, 9))
         Main.CurrentRightContextMenuClearAudiogram.PerformClick()
         Assert.False(MainForm.CurrentRight500DataState Or MainForm.CurrentRight8KDataState)
         Assert.True(CBool(GetField(Main, "SplitRight")))
         Assert.All(Enumerable.Range(9, 8), Sub(i) Assert.Equal("", CurrentCell(Main, i).Text))
+        Dim Seen As List(Of String) = AnswerMessages("OK")
+        Main.Save_Button.PerformClick()
+        Assert.Equal({"You must first select a frequency before you can save any thresholds."}, Seen)
     End Sub
 
     <Fact>

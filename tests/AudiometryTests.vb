@@ -164,6 +164,11 @@ Public Class AudiometryTests
         Assert.NotNull(CurrentCell(Main, 16))
         Assert.All(Enumerable.Range(1, 16), Sub(i) Assert.Equal("", CurrentCell(Main, i).Text))
         Assert.False(Main.Menu_File_Save.Enabled)
+        ' Left 4 kHz was selected; in the split row cell 5 is 3 kHz, so nothing stays selected.
+        Dim Seen As List(Of String) = AnswerMessages("OK")
+        Main.Save_Button.PerformClick()
+        Assert.Equal({"You must first select a frequency before you can save any thresholds."}, Seen)
+        Assert.False(MainForm.CurrentLeft3KDataState)
     End Sub
 
 End Class

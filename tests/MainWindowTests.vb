@@ -118,6 +118,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub FileExportWritesTheScreenUnderTheWindowAsTheChosenImageType()
         Dim Main As MainForm = StartMainForm()
+        Main.Location = New Point(100, 60)
         Application.DoEvents()
         Dim Path As String = IO.Path.GetFullPath("window.png")
         File.Delete(Path)
@@ -125,9 +126,9 @@ Public Class MainWindowTests
         Main.Menu_File_Export.PerformClick()
         Using Shot As New Bitmap(Path)
             Assert.Equal(Imaging.ImageFormat.Png, Shot.RawFormat)
-            Assert.Equal(Main.Size, Shot.Size)
-            ' The level display's colour is on the screen the export copied.
-            Assert.Contains(Enumerable.Range(0, Shot.Width \ 4).SelectMany(Function(x) Enumerable.Range(0, 200).Select(Function(y) Shot.GetPixel(x * 4, y).ToArgb())), Function(c) c = Main.Level_Label.BackColor.ToArgb())
+            ' The window's client area wherever it stands: the level display is at its own place.
+            Assert.Equal(Main.ClientSize, Shot.Size)
+            Assert.Equal(Main.Level_Label.BackColor.ToArgb(), Shot.GetPixel(Main.Level_Label.Left + 5, Main.Level_Label.Top + 5).ToArgb())
         End Using
     End Sub
 

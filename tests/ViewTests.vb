@@ -99,6 +99,17 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub UntickingAgeCorrectedShiftUnticksTheRowsItEnabled()
+        Dim Main As MainForm = StartMainForm()
+        Main.Menu_View_AgeCorrectedShift.PerformClick()
+        Main.Menu_View_STS.PerformClick()
+        Main.Menu_View_AverageHearingLevel.PerformClick()
+        Main.Menu_View_AgeCorrectedSTS.PerformClick()
+        Main.Menu_View_AgeCorrectedShift.PerformClick()
+        Assert.False(Main.Menu_View_STS.Checked Or Main.Menu_View_AverageHearingLevel.Checked Or Main.Menu_View_AgeCorrectedSTS.Checked)
+    End Sub
+
+    <Fact>
     Public Sub BaselineOlderThanTheCurrentAgeIsRefused()
         Dim Main As MainForm = StartMainForm()
         RaiseClick(CType(GetField(Main, "Row_Header"), Label())(0))
