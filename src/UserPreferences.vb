@@ -284,18 +284,18 @@ Public Class UserPreferences
     End Class
 
     Private Shared Sub DeleteDataItem(ByVal [Setting] As SettingData)
-        ' delete [Setting]'s data record from the database
-        Throw New Exception("DeleteDataItem is not coded!")
+        ' delete [Setting]'s data record: the preferences file is written again
+        SavePreferences()
     End Sub
 
     Private Shared Sub SaveNewDataItem(ByVal [Setting] As SettingData)
-        ' create new [Setting] data record to the database
-        Throw New Exception("SaveNewDataItem is not coded!")
+        ' create new [Setting] data record: the preferences file is written again
+        SavePreferences()
     End Sub
 
     Private Shared Sub UpdateDataItem(ByVal [Setting] As SettingData)
-        ' update [Setting]'s data record to the database
-        Throw New Exception("UpdateDataItem is not coded!")
+        ' update [Setting]'s data record: the preferences file is written again
+        SavePreferences()
     End Sub
 
 End Class

@@ -112,7 +112,9 @@ Public Class MainWindowTests
     Public Sub HelpOpensItsWindow()
         Dim Main As MainForm = StartMainForm()
         Main.Menu_Help_TELROMEXHelp.PerformClick()
-        Assert.True(Application.OpenForms.OfType(Of Help)().Single().Visible)
+        Dim Shown As Help = Application.OpenForms.OfType(Of Help)().Single()
+        Assert.True(Shown.Visible)
+        Assert.Contains("Enter stores the present level in the chosen cell.", Shown.HelpTextBox.Text)
     End Sub
 
     <Fact>

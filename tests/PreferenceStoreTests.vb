@@ -19,4 +19,29 @@ Public Class PreferenceStoreTests
         Assert.Equal("none", UserPreferences.GetPreference("Session only", "none"))
     End Sub
 
+    <Fact>
+    Public Sub WithAutoSaveEachPersistedChangeIsInTheFileAtOnce()
+        Dim Path As String = UserPreferences.DefaultFileName()
+        File.Delete(Path)
+        UserPreferences.FetchPreferences()
+        UserPreferences.AutoSave = True
+        Try
+            ' FetchPreferences reads the file again, dropping what is only in memory.
+            UserPreferences.SavePreference("Examiner", "J. Smith", True)
+            UserPreferences.SavePreference("Booth", 3, True)
+            UserPreferences.FetchPreferences()
+            Assert.Equal("J. Smith", UserPreferences.GetPreference("Examiner", ""))
+            UserPreferences.SavePreference("Examiner", "A. Jones", True)
+            UserPreferences.FetchPreferences()
+            Assert.Equal("A. Jones", UserPreferences.GetPreference("Examiner", ""))
+            UserPreferences.SavePreference("Examiner", Nothing, True)
+            UserPreferences.FetchPreferences()
+            Assert.Equal("none", UserPreferences.GetPreference("Examiner", "none"))
+            Assert.Equal(3, UserPreferences.GetPreference("Booth", 0))
+        Finally
+            UserPreferences.AutoSave = False
+            File.Delete(Path)
+        End Try
+    End Sub
+
 End Class
