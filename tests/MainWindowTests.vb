@@ -76,23 +76,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub FileExitAsksToSaveAnEditedCaseThenWritesTheConfigAndEnds()
-        Dim Folder As String = Nothing
-        DisposeOpenForms()
-        Dim Program As Process = StartProgram("GettingStarted=False" & vbCrLf & "HLStep=10" & vbCrLf, Folder)
-        Dim Main As IntPtr = WaitForWindow(MainForm.TitleString)
-        ' Space presses the focused + button, which edits the case; then File > Exit.
-        SendKey(Main, "space")
-        SendKey(Main, "f", alt:=True)
-        SendKey(Main, "x")
-        ' The save question, not answered Yes.
-        CloseWindow(WaitForWindow(MainForm.TitleString))
-        Assert.True(Program.WaitForExit(20000))
-        Assert.Equal("GettingStarted=False" & Environment.NewLine & "HLStep=10" & Environment.NewLine, File.ReadAllText(Path.Combine(Folder, "TELROMEX.cfg")))
-    End Sub
-
-    <Fact>
-    Public Sub AfterGettingStartedContinuesTheMainWindowTakesClicksAndMenus()
+    Public Sub AfterGettingStartedTheWindowTakesClicksAndFileExitAsksToSaveThenWritesTheConfig()
         Dim Folder As String = Nothing
         DisposeOpenForms()
         Dim Program As Process = StartProgram("GettingStarted=True" & vbCrLf & "HLStep=5" & vbCrLf, Folder)

@@ -15,9 +15,6 @@ Module ProgramProcess
     Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Integer) As IntPtr
     Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal propagate As Integer, ByVal mask As IntPtr, <MarshalAs(UnmanagedType.LPArray)> ByVal xevent As Long()) As Integer
     Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
-    Private Declare Function XSetInputFocus Lib "libX11.so.6" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
-    Private Declare Function XStringToKeysym Lib "libX11.so.6" (ByVal name As String) As IntPtr
-    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
     Private Declare Function XTranslateCoordinates Lib "libX11.so.6" (ByVal display As IntPtr, ByVal source As IntPtr, ByVal target As IntPtr, ByVal x As Integer, ByVal y As Integer, ByRef targetX As Integer, ByRef targetY As Integer, ByRef child As IntPtr) As Integer
     Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
     Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal button As Integer, ByVal press As Integer, ByVal delay As IntPtr) As Integer
@@ -75,30 +72,6 @@ Module ProgramProcess
         Message(7) = XInternAtom(Display, "WM_DELETE_WINDOW", 0).ToInt64()
         XSendEvent(Display, window, 0, IntPtr.Zero, Message)
         XCloseDisplay(Display)
-    End Sub
-
-    ''' <summary>Presses and releases a key (an X keysym name such as "space" or "f"), with Alt if asked, in the window.</summary>
-    Sub SendKey(ByVal window As IntPtr, ByVal key As String, Optional ByVal alt As Boolean = False)
-        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
-        XSetInputFocus(Display, window, 2, IntPtr.Zero)
-        ' XKeyEvents (type, serial, send_event, display, window, root, subwindow, time, x y, x_root y_root,
-        ' state keycode, same_screen): Alt_L down, the key down and up with Alt's state, Alt_L up.
-        Dim Keys As New List(Of Tuple(Of Long, String, Long))
-        If alt Then Keys.Add(Tuple.Create(2L, "Alt_L", 0L))
-        Keys.Add(Tuple.Create(2L, key, If(alt, 8L, 0L)))
-        Keys.Add(Tuple.Create(3L, key, If(alt, 8L, 0L)))
-        If alt Then Keys.Add(Tuple.Create(3L, "Alt_L", 8L))
-        For Each Stroke As Tuple(Of Long, String, Long) In Keys
-            Dim Press(23) As Long
-            Press(0) = Stroke.Item1
-            Press(4) = window.ToInt64()
-            Press(5) = XDefaultRootWindow(Display).ToInt64()
-            Press(10) = Stroke.Item3 Or (CLng(XKeysymToKeycode(Display, XStringToKeysym(Stroke.Item2))) << 32)
-            Press(11) = 1
-            XSendEvent(Display, window, 0, IntPtr.Zero, Press)
-        Next
-        XCloseDisplay(Display)
-        Threading.Thread.Sleep(500)
     End Sub
 
     ''' <summary>Moves the pointer to a point of the window and clicks the left button there, as the X server's own input.</summary>
