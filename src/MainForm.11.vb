@@ -32,6 +32,7 @@ Partial Public Class MainForm
             ' Every field must be a number, "NR" or blank. Any other field stops the check, and
             ' nothing is written to Baseline.
             For I = 0 To NumberOfFrequencies - 1
+                If FormatOk = False Then Exit For
                 If I > TempParsed.GetUpperBound(0) Then
                     FormatOk = False
                     Exit For
@@ -132,6 +133,7 @@ Partial Public Class MainForm
             If TempParsed.GetUpperBound(0) <> (RightIndex - LeftIndex - 1) Then FormatOk = False
 
             For I = LeftIndex To RightIndex - 1
+                If FormatOk = False Then Exit For
                 If I - LeftIndex > TempParsed.GetUpperBound(0) Then
                     FormatOk = False
                     Exit For

@@ -78,6 +78,12 @@ Public Class AudiogramFileTests
         Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,20", "short.agm"))
         Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,XX,20,25,30,35", "text.agm"))
         Assert.Equal({"Error- Invalid/Corrupt data file"}, OpenAudiogram(Main, Main.CurrentRightContextMenu, Main.CurrentRightContextMenuOpenAudiogram, CurrentCell(Main, 9), "10,15,20", "short.agm"))
+        ' Eight fields, one blank: the baseline readers must not let the blank undo the count check.
+        Main.Menu_View_Baseline.PerformClick()
+        Dim Baseline As Label() = CType(GetField(Main, "BaselineLabel"), Label())
+        Assert.Equal({"Error- Invalid/Corrupt data file"}, OpenAudiogram(Main, Main.BaselineLeftContextMenu, Main.BaselineLeftContextMenuOpenAudiogram, Baseline(1), "10,20,,40,50,60,70,80" & vbCrLf))
+        Assert.Equal({"Error- Invalid/Corrupt data file"}, OpenAudiogram(Main, Main.BaselineRightContextMenu, Main.BaselineRightContextMenuOpenAudiogram, Baseline(8), "10,20,,40,50,60,70,80" & vbCrLf))
+        Assert.All(Enumerable.Range(1, 14), Sub(i) Assert.Equal("", Baseline(i).Text))
         Assert.Equal("30", CurrentCell(Main, 1).Text)
         Assert.True(CBool(GetField(Main, "SplitLeft")))
     End Sub
@@ -96,10 +102,10 @@ Public Class AudiogramFileTests
         Dim Baseline As Label() = CType(GetField(Main, "BaselineLabel"), Label())
         OpenAudiogram(Main, Main.BaselineLeftContextMenu, Main.BaselineLeftContextMenuOpenAudiogram, Baseline(1), "10,,15,20,25,30,NR" & vbCrLf)
         MainForm.CaseEdited = False
-        OpenAudiogram(Main, Main.BaselineRightContextMenu, Main.BaselineRightContextMenuOpenAudiogram, Baseline(8), "0,5,,NR,10,15,20" & vbCrLf)
+        OpenAudiogram(Main, Main.BaselineRightContextMenu, Main.BaselineRightContextMenuOpenAudiogram, Baseline(8), "0,5,,NR,10,15," & vbCrLf)
         Assert.True(Main.Menu_File_Save.Enabled)
-        Assert.Equal({"10", "", "15", "20", "25", "30", "NR", "0", "5", "", "NR", "10", "15", "20"}, Enumerable.Range(1, 14).Select(Function(i) Baseline(i).Text))
-        Assert.False(MainForm.BaselineLeft1KDataState Or MainForm.BaselineRight2KDataState)
+        Assert.Equal({"10", "", "15", "20", "25", "30", "NR", "0", "5", "", "NR", "10", "15", ""}, Enumerable.Range(1, 14).Select(Function(i) Baseline(i).Text))
+        Assert.False(MainForm.BaselineLeft1KDataState Or MainForm.BaselineRight2KDataState Or MainForm.BaselineRight8KDataState)
         Assert.Equal(100, MainForm.Baseline(7))
     End Sub
 
