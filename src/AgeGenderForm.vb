@@ -206,6 +206,17 @@ Partial Public Class AgeGenderForm
     End Sub
     Private Sub OKButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OKButton.Click
 
+        '*************
+        'Serious error checking
+        '*************
+        ' Nothing reaches MainForm until the ages pass. Equal ages pass; only a baseline above the
+        ' current age keeps the dialog open.
+        If CShort(LeftBaselineAgeComboBox.SelectedValue) > CShort(CurrentAgeComboBox.SelectedValue) Or _
+            (Not SameCheckBox.Checked And CShort(RightBaselineAgeComboBox.SelectedValue) > CShort(CurrentAgeComboBox.SelectedValue)) Then
+            MessageBox.Show("The Current Age must be greater than the Baseline Age.")
+            Exit Sub
+        End If
+
         '**************
         '  Assign various variables
         '**************
@@ -222,22 +233,10 @@ Partial Public Class AgeGenderForm
             MainForm.LeftBaselineAge = CShort(Int(dt2.Rows(LeftBaselineAgeComboBox.SelectedIndex)("code")))
             MainForm.RightBaselineAge = CShort(Int(dt3.Rows(RightBaselineAgeComboBox.SelectedIndex)("code")))
         End If
-        ' MainForm is updated before the age check; if the check fails, the form stays open so OK
-        ' can be pressed again.
         MainForm.GenderAgeSelected = True
         MainForm.CaseEdited = True
 
-
-        '*************
-        'Serious error checking
-        '*************
-        If MainForm.LeftBaselineAge > MainForm.CurrentAge Or _
-            MainForm.RightBaselineAge > MainForm.CurrentAge Then
-            ' Equal ages pass; only a baseline above the current age keeps the dialog open.
-            MessageBox.Show("The Current Age must be greater than the Baseline Age.")
-        Else
-            Me.Close()
-        End If
+        Me.Close()
 
     End Sub
 

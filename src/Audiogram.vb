@@ -164,6 +164,7 @@ Public Class Audiogram
             If MainForm.CurrentLeft4KDataState And MainForm.CurrentLeft6KDataState And (MainForm.Current(5) <> 100) And (MainForm.Current(6) <> 100) Then Connect_X(Image, 4, Current, LeftCurrentConnectionPen)
             If MainForm.CurrentLeft6KDataState And MainForm.CurrentLeft8KDataState And (MainForm.Current(6) <> 100) And (MainForm.Current(7) <> 100) Then Connect_X(Image, 5, Current, LeftCurrentConnectionPen)
         End If
+        If Not IsNothing(LeftPictureBox.Image) Then LeftPictureBox.Image.Dispose()
         LeftPictureBox.Image = Image
     End Sub
 
@@ -210,6 +211,7 @@ Public Class Audiogram
             If MainForm.CurrentRight4KDataState And MainForm.CurrentRight6KDataState And (MainForm.Current(12) <> 100) And (MainForm.Current(13) <> 100) Then Connect_Circle(Image, 4, Current, RightCurrentConnectionPen)
             If MainForm.CurrentRight6KDataState And MainForm.CurrentRight8KDataState And (MainForm.Current(13) <> 100) And (MainForm.Current(14) <> 100) Then Connect_Circle(Image, 5, Current, RightCurrentConnectionPen)
         End If
+        If Not IsNothing(RightPictureBox.Image) Then RightPictureBox.Image.Dispose()
         RightPictureBox.Image = Image
     End Sub
 
@@ -654,8 +656,8 @@ Public Class Audiogram
     Private Sub DrawCircle(ByVal x As Integer, ByVal y As Integer, ByVal Canvas As Object, ByVal Pen As Pen, ByVal MaxOutput As Boolean)
         Graphics = Graphics.FromImage(Canvas)
         Graphics.DrawEllipse(Pen, New Rectangle(x - CircleWidth / 2, y - CircleHeight / 2, CircleWidth, CircleHeight))
-        If MaxOutput = True Then DrawCircleArrow(x, y, Canvas, Pen.Color)
         Graphics.Dispose()
+        If MaxOutput = True Then DrawCircleArrow(x, y, Canvas, Pen.Color)
     End Sub
 
     Private Sub DrawX(ByVal x As Double, ByVal y As Double, ByVal Canvas As Object, ByVal pen As Pen, ByVal MaxOutput As Boolean)
@@ -668,8 +670,8 @@ Public Class Audiogram
         Graphics = Graphics.FromImage(Canvas)
         Graphics.DrawLine(pen, px1, py2, px2, py1)
         Graphics.DrawLine(pen, px1, py1, px2, py2)
-        If MaxOutput = True Then DrawXArrow(x, y, Canvas, pen.Color)
         Graphics.Dispose()
+        If MaxOutput = True Then DrawXArrow(x, y, Canvas, pen.Color)
     End Sub
 
     Private Sub DrawCircleArrow(ByVal x As Integer, ByVal y As Integer, ByVal Canvas As Object, ByVal color As Color)

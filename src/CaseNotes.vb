@@ -4,8 +4,8 @@ Imports System.ComponentModel
 Partial Public Class CaseNotes
 
     ''' <summary>
-    ''' Set only by the comments box's TextChanged handler. OK reads it to decide whether to mark
-    ''' the case as changed.
+    ''' Set by the comments box's TextChanged handler, and cleared once Load has filled the box. OK
+    ''' reads it to decide whether to mark the case as changed.
     ''' </summary>
     Dim Edited As Boolean = False
 
@@ -22,6 +22,7 @@ Partial Public Class CaseNotes
         If MainForm.Comments IsNot Nothing Then
             CommentsBox.Text = MainForm.Comments
         End If
+        Edited = False
         CommentsBox.HideSelection = False
         OK.Focus()
 

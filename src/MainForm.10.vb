@@ -748,8 +748,8 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Shows each count as a run of letters, up to six. A Yes count outside 0 to 6 keeps the plain
-    ''' number written first. A No label keeps its previous text for any count outside 0 to 6.
+    ''' Shows each count as a run of letters, up to six. A count outside 0 to 6 keeps the plain
+    ''' number written first.
     ''' </summary>
     Private Sub Update_Tally()
 
@@ -781,6 +781,7 @@ Partial Public Class MainForm
 
                 End Select
 
+                TallyTableNoLabel(column).Text = CStr(TallyTable(2, column))
                 Select Case TallyTable(2, column)
                     Case 0
                         TallyTableNoLabel(column).Text = ""

@@ -39,7 +39,7 @@ Partial Public Class MainForm
                 End If
                 Try
                     TempNumeric = Short.Parse(TempParsed(I))
-                Catch ex As FormatException
+                Catch ex As Exception
                     ' Short.Parse accepts trailing CR/LF after a number but not after "NR", so the
                     ' last field of a line-terminated file needs the explicit "NR" and CR/LF
                     ' checks. Blank fields are also allowed here.
@@ -140,7 +140,7 @@ Partial Public Class MainForm
                 End If
                 Try
                     TempNumeric = Short.Parse(TempParsed(I - LeftIndex))
-                Catch ex As FormatException
+                Catch ex As Exception
                     If TempParsed(I - LeftIndex) <> "NR" And TempParsed(I - LeftIndex) <> "NR" & Chr(13) & Chr(10) And TempParsed(I - LeftIndex) <> "" And TempParsed(I - LeftIndex) <> Chr(13) & Chr(10) Then
                         FormatOk = False
                         Exit For
@@ -168,7 +168,7 @@ Partial Public Class MainForm
                         If TempParsed(I - LeftIndex) = "NR" Or TempParsed(I - LeftIndex) = "NR" & Chr(13) & Chr(10) Then
                             Baseline(I + 1) = 100
                         Else
-                            TempParsed(I - LeftIndex) = Nothing
+                            Baseline(I + 1) = 0
                             Select Case I + 1
                                 Case BaselineRight500
                                     BaselineRight500DataState = False

@@ -547,7 +547,7 @@ Label100:
                     ' Short.Parse accepts trailing white space, so a last field ending in CR/LF
                     ' still parses as a number.
                     Value = Short.Parse(Values(G))
-                Catch ex As FormatException
+                Catch ex As Exception
                     ' Non-numeric fields are accepted only if they are "NR" or empty, with or
                     ' without a trailing CR/LF. Anything else rejects the whole file.
                     If (StrComp(Values(G), "NR") <> 0) And (StrComp(Values(G), "NR" & vbCrLf) <> 0) And _

@@ -15,7 +15,7 @@ Partial Public Class MainForm
 		Dim Index As Short
 		Dim AuditoryStrings() As String
 		Dim ErrorInDataFile As Boolean
-		Dim temp As System.FormatException
+		Dim temp As System.Exception
 
 		Dim LineNumberValue As Short
 		Dim TempLineNumberValue As Short
@@ -136,13 +136,13 @@ Partial Public Class MainForm
 			Case CurrentLeft4K : CurrentLabel(CurrentLeft4K).BackColor = LeftCellSelectedColor
 			Case CurrentLeft6K : CurrentLabel(CurrentLeft6K).BackColor = LeftCellSelectedColor
 			Case CurrentLeft8K : CurrentLabel(CurrentLeft8K).BackColor = LeftCellSelectedColor
-			Case CurrentRight500 : CurrentLabel(CurrentRight500).BackColor = LeftCellSelectedColor
-			Case CurrentRight1K : CurrentLabel(CurrentRight1K).BackColor = LeftCellSelectedColor
-			Case CurrentRight2K : CurrentLabel(CurrentRight2K).BackColor = LeftCellSelectedColor
-			Case CurrentRight3K : CurrentLabel(CurrentRight3K).BackColor = LeftCellSelectedColor
-			Case CurrentRight4K : CurrentLabel(CurrentRight4K).BackColor = LeftCellSelectedColor
-			Case CurrentRight6K : CurrentLabel(CurrentRight6K).BackColor = LeftCellSelectedColor
-			Case CurrentRight8K : CurrentLabel(CurrentRight8K).BackColor = LeftCellSelectedColor
+			Case CurrentRight500 : CurrentLabel(CurrentRight500).BackColor = RightCellSelectedColor
+			Case CurrentRight1K : CurrentLabel(CurrentRight1K).BackColor = RightCellSelectedColor
+			Case CurrentRight2K : CurrentLabel(CurrentRight2K).BackColor = RightCellSelectedColor
+			Case CurrentRight3K : CurrentLabel(CurrentRight3K).BackColor = RightCellSelectedColor
+			Case CurrentRight4K : CurrentLabel(CurrentRight4K).BackColor = RightCellSelectedColor
+			Case CurrentRight6K : CurrentLabel(CurrentRight6K).BackColor = RightCellSelectedColor
+			Case CurrentRight8K : CurrentLabel(CurrentRight8K).BackColor = RightCellSelectedColor
 		End Select
 	End Function
 
@@ -240,7 +240,7 @@ Partial Public Class MainForm
 				LeftCurrentFilename = MySaveFileDialog.FileName
 				TempAudiogramPath = GetPath(MySaveFileDialog.FileName)
 				If CurrentLeft500DataState = True Then
-					If Current(CurrentLeft500Data) >= HLMax Then
+					If Current(CurrentLeft500Data) > HLMax Then
 						DataString = "NR"
 					Else
 						DataString = CStr(Current(1))
@@ -249,9 +249,9 @@ Partial Public Class MainForm
 					DataString = ""
 				End If
 				' The record holds seven comma-separated fields ordered from 500 Hz to 8 kHz, e.g.
-				' "25,30,NR,,40,45,50". NR marks a level above HLMax (at 500 Hz a level equal to
-				' HLMax counts too), and an empty field marks a frequency without data. Only
-				' indices that match a CurrentLeft...Data constant add a field.
+				' "25,30,NR,,40,45,50". NR marks a level above HLMax, and an empty field marks a
+				' frequency without data. Only indices that match a CurrentLeft...Data constant
+				' add a field.
 				For loopvar = 2 To CurrentColumns / 2
 					Select Case loopvar
 						Case CurrentLeft1KData
@@ -337,7 +337,7 @@ Partial Public Class MainForm
 				RightCurrentFilename = MySaveFileDialog.FileName
 				TempAudiogramPath = GetPath(MySaveFileDialog.FileName)
 				If CurrentRight500DataState = True Then
-					If Current(CurrentRight500Data) >= HLMax Then
+					If Current(CurrentRight500Data) > HLMax Then
 						DataString = "NR"
 					Else
 						DataString = CStr(Current(CurrentRight500Data))
@@ -467,22 +467,22 @@ Partial Public Class MainForm
 		End If
 
 		If CellIndex > CurrentLeft8K Then
-			If SplitLeft = True Then
-				CurrentLabel(CurrentLeft1KSplitLeft).BackColor = LeftCellSelectedColor
-				CurrentLabel(CurrentLeft1KSplitLeft).ForeColor = LeftCellSelectedFontColor
-				CurrentLabel(CurrentLeft1KSplitRight).BackColor = LeftCellSelectedColor
-				CurrentLabel(CurrentLeft1KSplitRight).ForeColor = LeftCellSelectedFontColor
+			If SplitRight = True Then
+				CurrentLabel(CurrentRight1KSplitLeft).BackColor = RightCellSelectedColor
+				CurrentLabel(CurrentRight1KSplitLeft).ForeColor = RightCellSelectedFontColor
+				CurrentLabel(CurrentRight1KSplitRight).BackColor = RightCellSelectedColor
+				CurrentLabel(CurrentRight1KSplitRight).ForeColor = RightCellSelectedFontColor
 				Exit Sub
 			Else
 				CurrentLabel(CellIndex).BackColor = RightCellSelectedColor
 				CurrentLabel(CellIndex).ForeColor = RightCellSelectedFontColor
 			End If
 		Else
-			If SplitRight = True Then
-				CurrentLabel(CurrentRight1KSplitLeft).BackColor = RightCellSelectedColor
-				CurrentLabel(CurrentRight1KSplitLeft).ForeColor = RightCellSelectedFontColor
-				CurrentLabel(CurrentRight1KSplitRight).BackColor = RightCellSelectedColor
-				CurrentLabel(CurrentRight1KSplitRight).ForeColor = RightCellSelectedFontColor
+			If SplitLeft = True Then
+				CurrentLabel(CurrentLeft1KSplitLeft).BackColor = LeftCellSelectedColor
+				CurrentLabel(CurrentLeft1KSplitLeft).ForeColor = LeftCellSelectedFontColor
+				CurrentLabel(CurrentLeft1KSplitRight).BackColor = LeftCellSelectedColor
+				CurrentLabel(CurrentLeft1KSplitRight).ForeColor = LeftCellSelectedFontColor
 				Exit Sub
 			Else
 				CurrentLabel(CellIndex).BackColor = LeftCellSelectedColor

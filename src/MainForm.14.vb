@@ -285,8 +285,11 @@ Partial Public Class MainForm
 
             Stream.Close()
 
-        Catch
+        Catch ex As UnauthorizedAccessException
             MessageBox.Show("I/O Error - Unauthorized File Access...")
+        Catch ex As Exception
+            If Stream IsNot Nothing Then Stream.Close()
+            MessageBox.Show(message015)
         End Try
 
     End Sub

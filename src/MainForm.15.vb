@@ -15,6 +15,8 @@ Partial Public Class MainForm
         Dim strmFile As New FileStream(FileName, FileMode.Open, FileAccess.Read)
         Dim ht As Hashtable
         Dim fmt As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
+        fmt.Binder = New CaseFileBinder()
+        Try
         ht = CType(fmt.Deserialize(strmFile), Hashtable)
 
         Current = CType(ht.Item("Current"), Short())
@@ -201,6 +203,11 @@ Partial Public Class MainForm
         Menu_View_AgeCorrectedSTS.Enabled = CType(ht.Item("Menu_View_AgeCorrectedSTS.Enabled"), Boolean)
 
         strmFile.Close()
+        Catch ex As Exception
+            strmFile.Close()
+            MessageBox.Show(message014)
+            Exit Sub
+        End Try
 
         CaseLocation = FileName
         CaseEdited = False
@@ -283,9 +290,9 @@ Partial Public Class MainForm
         result = OpenDialog.ShowDialog 'Show the dialog
         If result = DialogResult.OK Then
             FileOk = True
-            TempCasePath = OpenDialog.FileName
+            TempCasePath = GetPath(OpenDialog.FileName)
 
-            If OpenDialog.FileName.EndsWith(".mcf") = False And OpenDialog.FileName.EndsWith(".MCF") = False Then
+            If OpenDialog.FileName.ToUpper.EndsWith(".MCF") = False Then
                 Display_Message(message001)
                 FileOk = False
             End If
@@ -297,6 +304,7 @@ Partial Public Class MainForm
         End If
 
         FileName = OpenDialog.FileName 'points to the save path of the temp file and the path of the open case file
+        OpenDialog.Dispose()
 
     End Sub
 
@@ -401,5 +409,23 @@ Partial Public Class MainForm
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Lets a case file name only the types that Save_Case writes: a Hashtable of Short, Integer,
+    ''' Decimal, Boolean and String values and their arrays. Any other type is refused.
+    ''' </summary>
+    Private Class CaseFileBinder
+        Inherits SerializationBinder
+
+        Private Shared ReadOnly CaseTypes() As Type = {GetType(Hashtable), GetType(Short), GetType(Short()), GetType(Short(,)), _
+            GetType(Integer), GetType(Integer()), GetType(Decimal), GetType(Decimal()), GetType(Boolean), GetType(String)}
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each CaseType As Type In CaseTypes
+                If CaseType.FullName = typeName Then Return CaseType
+            Next
+            Throw New SerializationException("A case file holds no " & typeName)
+        End Function
+    End Class
 
 End Class

@@ -297,7 +297,7 @@ Partial Public Class MainForm
                         .BackColor = LeftCellUnselectedColor
                     Else
                         .ContextMenu = CurrentRightContextMenu
-                        .BackColor = LeftCellUnselectedColor
+                        .BackColor = RightCellUnselectedColor
                     End If
 
                 End If
@@ -667,7 +667,7 @@ Partial Public Class MainForm
 
                 End If
 
-                If IsNothing(Baseline(i)) Then
+                If Not IsNothing(Baseline(i)) Then
 
                     .Text = CStr(Baseline(i))
 
@@ -738,7 +738,7 @@ Partial Public Class MainForm
 
                 End If
 
-                If IsNothing(Shift(i)) Then
+                If Not IsNothing(Shift(i)) Then
 
                     .Text = CStr(Shift(i))
 
@@ -776,7 +776,7 @@ Partial Public Class MainForm
 
             End With
 
-            AddHandler BaselineLabel(i).Click, AddressOf Baseline_MouseClick
+            AddHandler ShiftLabel(i).Click, AddressOf Baseline_MouseClick
 
         Next
 

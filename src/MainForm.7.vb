@@ -454,7 +454,7 @@ Partial Public Class MainForm
             CurrentLabel(CurrentRight1KSplitRight).ForeColor = RightCellSelectedFontColor
         Else
             ' If not split 1K highlight individual cell
-            If CurrentCell > 8 Then
+            If CurrentCell > CurrentLeft8K Then
                 CurrentLabel(CurrentCell).BackColor = RightCellSelectedColor
                 CurrentLabel(CurrentCell).ForeColor = RightCellSelectedFontColor
             Else

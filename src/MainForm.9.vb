@@ -449,13 +449,13 @@ Partial Public Class MainForm
 			FileName = OpenFileDialog1.FileName
 			TempAudiogramPath = CStr(GetPath(FileName))
 			AudiogramPathState = True
-			' Only ".agm" or ".AGM" pass; a mixed-case ending such as ".Agm" is rejected.
-			' TempAudiogramPath is already updated, so the next dialog opens in that folder even
-			' when the file is rejected.
-			If Not OpenFileDialog1.FileName.EndsWith(".agm") And Not OpenFileDialog1.FileName.EndsWith(".AGM") Then
+			' The ".agm" ending passes in any case. TempAudiogramPath is already updated, so the
+			' next dialog opens in that folder even when the file is rejected.
+			If Not OpenFileDialog1.FileName.ToUpper.EndsWith(".AGM") Then
 				Display_Message(message001)
 				FileOk = False
 			End If
+			OpenFileDialog1.Dispose()
 		Else
 			FileOk = False
 			OpenFileDialog1.Dispose()
@@ -720,8 +720,10 @@ Partial Public Class MainForm
 					ReadPoint = ""
 				Next 
 			Next 
+			SrReader.Close()
 			FileOk = True
 		Catch
+			If Not IsNothing(SrReader) Then SrReader.Close()
 			FileOk = False
 		End Try
 		
@@ -734,13 +736,13 @@ Partial Public Class MainForm
 		Dim Output As String
 		Dim CharSplit() As Char
 		
-		MyData = GetFileContents(FileName)
+		MyData = GetFileContents(FullPath)
 		ReDim CharSplit(0)
 		CharSplit(0) = ","
 		MyDataSplit = MyData.Split(CharSplit)
 		' More than eight fields shows the error but does not stop the method; fields 0 to 6 are
-		' still shown. Fewer than seven fields throws in the loop below. If the file cannot be
-		' read, GetFileContents returns Nothing and Split throws.
+		' still shown. Fewer than seven fields throws in the loop below, as does a file that
+		' cannot be read, for which GetFileContents returns an empty string.
 		If MyDataSplit.GetUpperBound(0) > 7 Then
 			MessageBox.Show("Error- Invalid/Corrupt data file")
 		End If
@@ -767,8 +769,10 @@ Partial Public Class MainForm
 			objReader.Close()
 			Return strContents
 		Catch ex As Exception
-			' On any read error the message goes to ErrInfo and the function returns Nothing.
+			' On any read error the message goes to ErrInfo and the function returns an empty
+			' string, which the audiogram readers refuse as a malformed file.
 			ErrInfo = ex.Message
+			Return ""
 		End Try
 		
 	End Function

@@ -105,11 +105,12 @@ Public Class UserPreferences
             If m_Preferences.ContainsKey(hash) Then
                 ' already exists
                 Data = CType(m_Preferences.Item(hash), SettingData)
-                If Data.Value = sVal Then
+                If Data.Value = sVal AndAlso (Data.Persist Or Not Persist) Then
                     ' has not been modified.  nothing to do.
                     Return
                 Else
                     Data.Value = sVal
+                    If Persist Then Data.Persist = True
 
                     If Persist AndAlso m_AutoSave Then
                         UpdateDataItem(Data)
@@ -164,6 +165,7 @@ Public Class UserPreferences
             Try
                 d = CType(f.Deserialize(fl), PersistData())
             Catch ex As Exception
+                fl.Close()
                 Throw New Exception("Unable to deserialize: " & ex.Message, ex)
             End Try
 

@@ -43,7 +43,7 @@ Public Class AudiogramFileTests
 
     Private Function OpenAudiogram(ByVal main As MainForm, ByVal menu As ContextMenu, ByVal item As MenuItem, ByVal cell As Control, ByVal contents As String, Optional ByVal name As String = "test.agm") As List(Of String)
         Dim Path As String = IO.Path.GetFullPath(name)
-        File.WriteAllText(Path, contents)
+        If contents IsNot Nothing Then File.WriteAllText(Path, contents)
         Dim Seen As List(Of String) = AnswerMessages("OK")
         OpenMenuOn(menu, cell)
         WhenShown(Sub(dialog) ChooseFile(dialog, Path, 2))
@@ -58,14 +58,14 @@ Public Class AudiogramFileTests
         OpenMenuOn(Main.CurrentLeftContextMenu, CurrentCell(Main, 1))
         Main.CurrentLeftContextMenuSaveAudiogram.PerformClick()
         Assert.Equal({"Please select a 1kHz threshold before saving to file"}, Seen)
-        OpenAudiogram(Main, Main.CurrentLeftContextMenu, Main.CurrentLeftContextMenuOpenAudiogram, CurrentCell(Main, 1), "10,NR,,-10,90,45,NR" & vbCrLf)
-        Assert.Equal({"10", "NR", "", "-10", "90", "45", "NR"}, Enumerable.Range(1, 7).Select(Function(i) CurrentCell(Main, i).Text))
+        OpenAudiogram(Main, Main.CurrentLeftContextMenu, Main.CurrentLeftContextMenuOpenAudiogram, CurrentCell(Main, 1), "90,NR,,-10,90,45,NR" & vbCrLf)
+        Assert.Equal({"90", "NR", "", "-10", "90", "45", "NR"}, Enumerable.Range(1, 7).Select(Function(i) CurrentCell(Main, i).Text))
         Dim Saved As String = IO.Path.GetFullPath("saved.agm")
         File.Delete(Saved)
         WhenShown(Sub(dialog) ChooseFile(dialog, Saved))
         Main.CurrentLeftContextMenuSaveAudiogram.PerformClick()
         ' CR LF on every system: the readers take a last NR or empty field only bare or with CR LF.
-        Assert.Equal("10,NR,,-10,90,45,NR" & vbCrLf, File.ReadAllText(Saved))
+        Assert.Equal("90,NR,,-10,90,45,NR" & vbCrLf, File.ReadAllText(Saved))
     End Sub
 
     <Fact>
@@ -77,6 +77,9 @@ Public Class AudiogramFileTests
         Assert.Equal({"Unexpected file format"}, Open("1,2,3,4,5,6,7", "audiogram.txt"))
         Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,20", "short.agm"))
         Assert.Equal({"Error- Invalid/Corrupt data file"}, Open("10,15,XX,20,25,30,35", "text.agm"))
+        Using Locked As New FileStream("text.agm", FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Assert.Equal({"Error- Invalid/Corrupt data file"}, OpenAudiogram(Main, Main.CurrentLeftContextMenu, Main.CurrentLeftContextMenuOpenAudiogram, CurrentCell(Main, 1), Nothing, "text.agm"))
+        End Using
         Assert.Equal({"Error- Invalid/Corrupt data file"}, OpenAudiogram(Main, Main.CurrentRightContextMenu, Main.CurrentRightContextMenuOpenAudiogram, CurrentCell(Main, 9), "10,15,20", "short.agm"))
         ' Eight fields, one blank: the baseline readers must not let the blank undo the count check.
         Main.Menu_View_Baseline.PerformClick()
@@ -102,11 +105,13 @@ Public Class AudiogramFileTests
         Dim Baseline As Label() = CType(GetField(Main, "BaselineLabel"), Label())
         OpenAudiogram(Main, Main.BaselineLeftContextMenu, Main.BaselineLeftContextMenuOpenAudiogram, Baseline(1), "10,,15,20,25,30,NR" & vbCrLf)
         MainForm.CaseEdited = False
+        MainForm.Baseline(10) = 20
         OpenAudiogram(Main, Main.BaselineRightContextMenu, Main.BaselineRightContextMenuOpenAudiogram, Baseline(8), "0,5,,NR,10,15," & vbCrLf)
         Assert.True(Main.Menu_File_Save.Enabled)
         Assert.Equal({"10", "", "15", "20", "25", "30", "NR", "0", "5", "", "NR", "10", "15", ""}, Enumerable.Range(1, 14).Select(Function(i) Baseline(i).Text))
         Assert.False(MainForm.BaselineLeft1KDataState Or MainForm.BaselineRight2KDataState Or MainForm.BaselineRight8KDataState)
         Assert.Equal(100, MainForm.Baseline(7))
+        Assert.Equal(0, MainForm.Baseline(10))
     End Sub
 
     <Fact>
@@ -151,6 +156,12 @@ Public Class AudiogramFileTests
         Main.DownButton.PerformClick()
         Assert.False(MainForm.BaselineLeft2KDataState)
         Assert.Equal("", Cell.Text)
+        ' A click on a Shift cell ends the edit, as one on a Baseline cell does.
+        Main.Menu_View_Shift.PerformClick()
+        OpenMenuOn(Main.BaselineLeftContextMenu, CType(GetField(Main, "BaselineLabel"), Label())(3))
+        Main.BaselineLeftContextMenuEdit.PerformClick()
+        RaiseClick(CType(GetField(Main, "ShiftLabel"), Label())(2))
+        Assert.True(Main.UpButton.IsDisposed)
     End Sub
 
 End Class

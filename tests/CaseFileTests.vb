@@ -44,15 +44,35 @@ Public Class CaseFileTests
     End Sub
 
     <Fact>
-    Public Sub OpenCaseRefusesAnotherEnding()
+    Public Sub OpenCaseRefusesAnotherEndingAndFilesThatHoldNoCase()
         Dim Main As MainForm = StartMainForm()
         Dim Path As String = IO.Path.GetFullPath("case.txt")
         File.WriteAllText(Path, "not a case")
         Dim Seen As List(Of String) = AnswerMessages("OK")
         WhenShown(Sub(dialog) ChooseFile(dialog, Path, 2))
         Main.Menu_File_Open.PerformClick()
-        Assert.Equal({"Unexpected file format"}, Seen)
+        ' A damaged file, and a saved case that also holds a type that no case holds.
+        Dim Damaged As String = IO.Path.GetFullPath("damaged.mcf")
+        File.WriteAllText(Damaged, "not a case")
+        Dim Foreign As String = IO.Path.GetFullPath("foreign.mcf")
+        File.Delete(Foreign)
+        WhenShown(Sub(dialog) ChooseFile(dialog, Foreign))
+        Main.Menu_File_SaveAs.PerformClick()
+        Dim Formatter As New Runtime.Serialization.Formatters.Soap.SoapFormatter()
+        Dim Table As Hashtable = CType(Formatter.Deserialize(New MemoryStream(File.ReadAllBytes(Foreign))), Hashtable)
+        Table.Add("Link", New Uri("http://localhost/"))
+        Using Stream As New FileStream(Foreign, FileMode.Create)
+            Formatter.Serialize(Stream, Table)
+        End Using
+        For Each CaseFile As String In {Damaged, Foreign}
+            WhenShown(Sub(dialog) ChooseFile(dialog, CaseFile))
+            Main.Menu_File_Open.PerformClick()
+            ' The refused file is closed again.
+            File.Open(CaseFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        Next
+        Assert.Equal({"Unexpected file format", "Error- Invalid/Corrupt data file", "Error- Invalid/Corrupt data file"}, Seen)
         Assert.Null(MainForm.CaseLocation)
+        Assert.Null(MainForm.Comments)
     End Sub
 
     <Fact>

@@ -11,12 +11,15 @@ Public Class PreferenceStoreTests
         UserPreferences.SavePreference("Booth", 3, True)
         UserPreferences.SavePreference("Calibrated", Calibrated, True)
         UserPreferences.SavePreference("Session only", "x", False)
+        UserPreferences.SavePreference("Kept later", "y", False)
+        UserPreferences.SavePreference("Kept later", "y", True)
         UserPreferences.SavePreferences(Path)
         UserPreferences.FetchPreferences(Path)
         Assert.Equal("J. Smith", UserPreferences.GetPreference("examiner", ""))
         Assert.Equal(3, UserPreferences.GetPreference("Booth", 0))
         Assert.Equal(Calibrated, UserPreferences.GetPreference("Calibrated", Date.MinValue))
         Assert.Equal("none", UserPreferences.GetPreference("Session only", "none"))
+        Assert.Equal("y", UserPreferences.GetPreference("Kept later", "none"))
     End Sub
 
     <Fact>

@@ -118,10 +118,15 @@ Public Class ViewTests
         Patient.CurrentAgeComboBox.SelectedIndex = 10
         Patient.RightBaselineAgeComboBox.SelectedIndex = 11
         Dim Seen As List(Of String) = AnswerMessages("OK")
+        Dim Ages() As Short = {MainForm.CurrentAge, MainForm.RightBaselineAge}
         Patient.OKButton.PerformClick()
         Assert.Equal({"The Current Age must be greater than the Baseline Age."}, Seen)
         Assert.True(Patient.Visible)
         Assert.False(Main.Enabled)
+        ' Cancel after the refusal leaves the case's ages as they were.
+        Patient.AgeGenderFormCancelButton.PerformClick()
+        Assert.Equal(Ages, {MainForm.CurrentAge, MainForm.RightBaselineAge})
+        Assert.False(MainForm.GenderAgeSelected Or MainForm.CaseEdited)
     End Sub
 
     <Fact>
