@@ -1,6 +1,6 @@
 /*
  * Stand-in for the seven functions of the Windows gdi32.dll that the program declares to capture
- * the screen (GetScreen in MainForm.11.vb and Audiogram.vb): CreateDCA, CreateCompatibleDC,
+ * the screen (GetScreen in MainForm.AudiogramsAndBanners.vb and Audiogram.vb): CreateDCA, CreateCompatibleDC,
  * CreateCompatibleBitmap, SelectObject, BitBlt, DeleteObject and DeleteDC, with 32-bit handles.
  * The screen here is an X display: CreateDCA("DISPLAY") opens it and BitBlt copies a rectangle of
  * its root window with XGetImage into the bitmap selected into a memory DC.

@@ -6,7 +6,7 @@ Partial Public Class MainForm
 	'-- Shift Decoding ------------------------------------------------------
     ''' <summary> Un-highlights the shift table by restoring background colors</summary>
     ''' <remarks> This function loops through the Shift Labels and sets the background
-    ''' color of to the default level as defined in DefineConstants.vb.</remarks>
+    ''' color of to the default level as defined in MainForm.Constants.vb.</remarks>
     Private Sub Un_Highlight_Shift()
 		
 		Dim i As Short
@@ -40,7 +40,7 @@ Partial Public Class MainForm
 	
     ''' <summary> Un-highlights the STS table by restoring background colors</summary>
     ''' <remarks> This function loops through the STS Labels and sets the background
-    ''' color of to the default level as defined in DefineConstants.vb.</remarks>
+    ''' color of to the default level as defined in MainForm.Constants.vb.</remarks>
     Private Sub Un_Highlight_STS()
 		
 		Dim i As Short
@@ -73,7 +73,7 @@ Partial Public Class MainForm
     ''' colors</summary>
     ''' <remarks> This function loops through the Average Hearing Labels and sets 
     ''' the background color of to the default level as defined in 
-    ''' DefineConstants.vb.</remarks>
+    ''' MainForm.Constants.vb.</remarks>
     Private Sub Un_Highlight_AverageHL()
 		
 		Dim i As Short
@@ -106,7 +106,7 @@ Partial Public Class MainForm
     ''' colors</summary>
     ''' <remarks> This function loops through the age corrected shift Labels and sets 
     ''' the background color of to the default level as defined in 
-    ''' DefineConstants.vb.</remarks>
+    ''' MainForm.Constants.vb.</remarks>
     Private Sub Un_Highlight_AgeCorrectedShift()
 		
 		Dim i As Short
@@ -138,7 +138,7 @@ Partial Public Class MainForm
     ''' colors</summary>
     ''' <remarks> This function loops through the age corrected STS Labels and sets 
     ''' the background color of to the default level as defined in 
-    ''' DefineConstants.vb.</remarks>
+    ''' MainForm.Constants.vb.</remarks>
     Private Sub Un_Highlight_AgeCorrectedSTS()
 		
 		Dim i As Short
