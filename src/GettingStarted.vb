@@ -10,13 +10,10 @@ Public Class GettingStarted
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim Status As Boolean
-
-        Status = True
 
         ' The checkbox starts checked, so continuing without changing it keeps
         ' ViewGettingStarted True.
-        If CheckBox1.Checked = Status Then
+        If CheckBox1.Checked = True Then
             MainForm.ViewGettingStarted = True
         Else
             MainForm.ViewGettingStarted = False

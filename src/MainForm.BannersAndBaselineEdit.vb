@@ -516,7 +516,6 @@ Label100:
     End Sub
     'Current Context Menu
     Private Sub CurrentLeftContextMenuOpenAudiogram_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CurrentLeftContextMenuOpenAudiogram.Click
-        Dim Proceed As Boolean = True
         Dim G, Index As Short
         Dim Values() As String
         Dim Value As Short, Count As Short = 7, Wave As Boolean = True
@@ -530,8 +529,7 @@ Label100:
 
         Open_Audiogram_File()
 
-        ' Proceed is always True here, so this only tests FileOk.
-        If FileOk = Proceed Then
+        If FileOk = True Then
             'assign values from selected audiogram to left current array
             'enter data into left current 
             Values = GetFileContents(FileName, "").Split(","c)

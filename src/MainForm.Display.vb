@@ -12,16 +12,6 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub Re_Display()
 
-        ' None of these flags is changed in this method. A test such as "ViewBaselineState =
-        ' BaselineSide = True" therefore reads as ((ViewBaselineState = True) = True), which holds
-        ' exactly when the view state is True.
-        Dim CurrentSide As Boolean = True
-        Dim BaselineSide As Boolean = True
-        Dim ShiftSide As Boolean = True
-        Dim CorrectedSide As Boolean = True
-        Dim CurrentAgeCorrectionSide As Boolean = True
-        Dim STSSide As Boolean = True
-        Dim SquareSide As Boolean = True
         Dim db As Short
 
 #Region " Current Data Normalization "
@@ -99,7 +89,7 @@ Partial Public Class MainForm
 
 #Region " Baseline Data Normalization "
 
-        If ViewBaselineState = BaselineSide = True Then
+        If ViewBaselineState Then
             Dim cb As Short
 
             For cb = 1 To BaselineColumns Step 1
@@ -109,7 +99,7 @@ Partial Public Class MainForm
                     ' empty cell, a value above HLMax shows "NR", and anything else shows the
                     ' number. A value equal to HLMax still shows as a number.
                     Case BaselineLeft500
-                        If BaselineLeft500DataState = BaselineSide = True Then
+                        If BaselineLeft500DataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -119,7 +109,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineLeft1K
-                        If BaselineLeft1KDataState = BaselineSide = True Then
+                        If BaselineLeft1KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -129,7 +119,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineLeft2K
-                        If BaselineLeft2KDataState = BaselineSide = True Then
+                        If BaselineLeft2KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -139,7 +129,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineLeft3K
-                        If BaselineLeft3KDataState = BaselineSide = True Then
+                        If BaselineLeft3KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -149,7 +139,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineLeft4K
-                        If BaselineLeft4KDataState = BaselineSide = True Then
+                        If BaselineLeft4KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -159,7 +149,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineLeft6K
-                        If BaselineLeft6KDataState = BaselineSide = True Then
+                        If BaselineLeft6KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -169,7 +159,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineLeft8K
-                        If BaselineLeft8KDataState = BaselineSide = True Then
+                        If BaselineLeft8KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -180,7 +170,7 @@ Partial Public Class MainForm
                         End If
 
                     Case BaselineRight500
-                        If BaselineRight500DataState = BaselineSide = True Then
+                        If BaselineRight500DataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -190,7 +180,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineRight1K
-                        If BaselineRight1KDataState = BaselineSide = True Then
+                        If BaselineRight1KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -200,7 +190,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineRight2k
-                        If BaselineRight2KDataState = BaselineSide = True Then
+                        If BaselineRight2KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -210,7 +200,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineRight3K
-                        If BaselineRight3KDataState = BaselineSide = True Then
+                        If BaselineRight3KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -220,7 +210,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineRight4K
-                        If BaselineRight4KDataState = BaselineSide = True Then
+                        If BaselineRight4KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -230,7 +220,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineRight6K
-                        If BaselineRight6KDataState = BaselineSide = True Then
+                        If BaselineRight6KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -240,7 +230,7 @@ Partial Public Class MainForm
                             BaselineLabel(cb).Text = ""
                         End If
                     Case BaselineRight8K
-                        If BaselineRight8KDataState = BaselineSide = True Then
+                        If BaselineRight8KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
                             Else
@@ -271,7 +261,7 @@ Partial Public Class MainForm
 
 #Region " Shift Normalization "
 
-        If ViewShiftState = ShiftSide = True Then
+        If ViewShiftState Then
 
             Dim sb As Short
             For sb = 1 To ShiftColumns Step 1
@@ -311,7 +301,7 @@ Partial Public Class MainForm
 
 #Region " Age Corrected Normalization "
 
-        If ViewAgeCorrectedState = CorrectedSide = True Then
+        If ViewAgeCorrectedState Then
 
             Dim rb As Short
             For rb = 1 To AgeCorrectedColumns Step 1
@@ -348,7 +338,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region " Age Correction Values "
-        If ViewAgeCorrectionValuesState = CurrentAgeCorrectionSide = True Then
+        If ViewAgeCorrectionValuesState Then
             ' Declaring rb again is allowed because each Dim sits in its own If block.
             Dim rb As Short
             For rb = 1 To CurrentAgeCorrectionValuesColumns Step 1
@@ -382,7 +372,7 @@ Partial Public Class MainForm
             Next rb
             ' This block is nested inside the current age-correction block. Baseline correction
             ' values are therefore refreshed only when both views are on.
-            If ViewBaselineState = BaselineSide = True Then
+            If ViewBaselineState Then
                 For rb = 1 To BaselineAgeCorrectionValuesColumns Step 1
 
                     If rb = AgeCorrectionValuesLeft2K Or rb = AgeCorrectionValuesLeft3K Or rb = AgeCorrectionValuesLeft4K Or _
@@ -421,7 +411,7 @@ Partial Public Class MainForm
 #Region " STS Normalization "
 
         ' STS values go through PrintDecimalCell, not PrintCell.
-        If ViewSTSState = STSSide = True Then
+        If ViewSTSState Then
 
             PrintDecimalCell(STSLeftDataState, STS(STSLeft), STSLabel(STSLeft))
             PrintDecimalCell(STSRightDataState, STS(STSRight), STSLabel(STSRight))
@@ -432,8 +422,7 @@ Partial Public Class MainForm
 
 #Region " Age Corrected STS Normalization "
 
-        ' SquareSide is always True here, so only ViewAgeCorrectedSTSState decides.
-        If ViewAgeCorrectedSTSState = SquareSide = True Then
+        If ViewAgeCorrectedSTSState Then
 
             PrintDecimalCell(AgeCorrectedSTSLeftDataState, AgeCorrectedSTS(AgeCorrectedSTSLeft), AgeCorrectedSTSLabel(AgeCorrectedSTSLeft))
             PrintDecimalCell(AgeCorrectedSTSRightDataState, AgeCorrectedSTS(AgeCorrectedSTSRight), AgeCorrectedSTSLabel(AgeCorrectedSTSRight))
@@ -445,9 +434,7 @@ Partial Public Class MainForm
 
 #Region " Average HL Display "
 
-        ' This uses the same SquareSide flag as the block above, so only ViewAverageHLState
-        ' decides.
-        If ViewAverageHLState = SquareSide = True Then
+        If ViewAverageHLState Then
 
             ' A current value of exactly 100 at 2K, 3K or 4K replaces the average with a message.
             ' The data states are checked only in that case. If any of the three states is False

@@ -578,33 +578,30 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Local Left1K is just True here, so Special3 and Special4 are 1 exactly when SplitLeft and
-    ''' SplitRight are True.
+    ''' LeftSplitCell and RightSplitCell are 1 exactly when SplitLeft and SplitRight are True.
     ''' </summary>
     Private Function RedimCurrentLabel()
 
-        Dim Left1K As Boolean = True
+        Dim ColumnCount As Short = CShort(CurrentColumns)
+        Dim SpareSlot As Short = 1
+        Dim LeftSplitCell As Short = 0
+        Dim RightSplitCell As Short = 0
 
-        Dim Special1 As Short = CShort(CurrentColumns)
-        Dim Special2 As Short = 1
-        Dim Special3 As Short = 0
-        Dim Special4 As Short = 0
-
-        If SplitLeft = Left1K Then
-            Special3 = 1
+        If SplitLeft Then
+            LeftSplitCell = 1
         End If
 
-        If SplitRight = Left1K Then
-            Special4 = 1
+        If SplitRight Then
+            RightSplitCell = 1
         End If
 
         ' The array is one slot larger than the returned count. Cells use indices 1 to the
         ' returned value.
-        ReDim CurrentLabel(Special1 + Special2 + Special3 + Special4)
+        ReDim CurrentLabel(ColumnCount + SpareSlot + LeftSplitCell + RightSplitCell)
 
         ' With 14 columns, the return is 14 when neither side is split, 15 with one split and 16
         ' with both.
-        Return Special1 + Special3 + Special4
+        Return ColumnCount + LeftSplitCell + RightSplitCell
 
     End Function
 

@@ -7,9 +7,8 @@ Partial Public Class MainForm
     Private Sub Menu_File_Open_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
                 Handles Menu_File_Open.Click
 
-        Dim FileCheck As Boolean = True 'value the file status flag must match before the case file is read
         Open_Case() 'openCase()
-        If FileOk = FileCheck Then
+        If FileOk = True Then
 
 
         Dim strmFile As New FileStream(FileName, FileMode.Open, FileAccess.Read)

@@ -206,7 +206,6 @@ Partial Public Class MainForm
     ''' data is drawn on the new labels.
     ''' </summary>
     Private Sub Re_Draw_Rows()
-        Dim Toggle As Boolean = True
 
         ' Destroy each row, if it exists
 
@@ -228,31 +227,31 @@ Partial Public Class MainForm
         BottomRow = Table.Top + 3 * CellHeight
 
         ' Draw the Current Ages Ref level Correction Row
-        If ViewAgeCorrectionValuesState = Toggle Then Build_Current_Age_Correction_Values_Row(Table.Left, BottomRow)
+        If ViewAgeCorrectionValuesState Then Build_Current_Age_Correction_Values_Row(Table.Left, BottomRow)
 
         ' Draw the Baseline Row
-        If ViewBaselineState = Toggle Then Build_Baseline_Row(Table.Left, BottomRow)
+        If ViewBaselineState Then Build_Baseline_Row(Table.Left, BottomRow)
 
         ' Draw the Base Ages Ref level Correction Row
-        If ViewAgeCorrectionValuesState And ViewBaselineState = Toggle Then Build_Baseline_Age_Correction_Values_Row(Table.Left, BottomRow)
+        If ViewAgeCorrectionValuesState And ViewBaselineState Then Build_Baseline_Age_Correction_Values_Row(Table.Left, BottomRow)
 
         ' Draw the Shift Row
-        If ViewShiftState = Toggle Then Build_Shift_Row(Table.Left, BottomRow)
+        If ViewShiftState Then Build_Shift_Row(Table.Left, BottomRow)
 
         ' Draw the Base STS Rows
-        If ViewSTSState = Toggle Then Build_STS_Row(Table.Left, BottomRow)
+        If ViewSTSState Then Build_STS_Row(Table.Left, BottomRow)
 
         ' Draw the Average Hearing Loss Row
-        If ViewAverageHLState = Toggle Then Build_Average_Hearing_Row(Table.Left, BottomRow)
+        If ViewAverageHLState Then Build_Average_Hearing_Row(Table.Left, BottomRow)
 
         ' Draw the AgeCorrected Row
-        If ViewAgeCorrectedState = Toggle Then Build_AgeCorrected_Row(Table.Left, BottomRow)
+        If ViewAgeCorrectedState Then Build_AgeCorrected_Row(Table.Left, BottomRow)
 
         '  Draw the Age Corrected STS Rows
-        If ViewAgeCorrectedSTSState = Toggle Then Build_Age_Corrected_STS_Row(Table.Left, BottomRow)
+        If ViewAgeCorrectedSTSState Then Build_Age_Corrected_STS_Row(Table.Left, BottomRow)
 
         ' Draw the Tally Table
-        If ViewTallyTableState = Toggle Then Build_Tally_Table(Table.Left, BottomRow)
+        If ViewTallyTableState Then Build_Tally_Table(Table.Left, BottomRow)
 
         ' Display current data on top of the rows
         Re_Display()
@@ -265,14 +264,13 @@ Partial Public Class MainForm
     ''' 15. With no split, both 1K split indices equal the single 1K cell and right 8K is 14.
     ''' </summary>
     Private Sub IndexCurrentCells()
-        Dim Toggle As Boolean = True
         Dim SplitLeftValue As Short = 0
         Dim SplitRightValue As Short = 0
 
         ' Transfers currently selected left and right average spilt frequency to current arrays 
 
-        If SplitLeft = Toggle Then SplitLeftValue = 1 Else SplitLeftValue = 0
-        If SplitRight = Toggle Then SplitRightValue = 1 Else SplitRightValue = 0
+        If SplitLeft Then SplitLeftValue = 1 Else SplitLeftValue = 0
+        If SplitRight Then SplitRightValue = 1 Else SplitRightValue = 0
 
         CurrentLeft500 = 1
         CurrentLeft1K = 2
@@ -317,22 +315,21 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub Update_Current()
-        Dim Toggle As Boolean = True
 
         ' Checks to see if a value exists yet in either the split left or split right cells; if not displays 
         ' the most recent value, but if already has a value deletes both bar values and buzzes an error.
         ' Does not perform calculations or advance to next column
 
-        If SplitLeft = Toggle Then ' The highlighted selection is the Left Split Average Row
+        If SplitLeft Then ' The highlighted selection is the Left Split Average Row
             ' Split 1K readings are kept only in CurrentSplitLeft, never in Current, because the
             ' Select Case below has no 1K case. The first reading goes in slot RightSide and the
             ' second in slot LeftSide.
             If CurrentCell = CurrentLeft1KSplitLeft Or CurrentCell = CurrentLeft1KSplitRight Then
                 ' Place Data
-                If CurrentLeft1KDataSplitRightState = Toggle Then
+                If CurrentLeft1KDataSplitRightState Then
                     ' Both slots already hold a reading, so a third one is refused and neither
                     ' slot is overwritten.
-                    If CurrentLeft1KDataSplitLeftState = Toggle Then
+                    If CurrentLeft1KDataSplitLeftState Then
                         ' Buzz Error
                         OneK_Select_Error()
                     Else ' Can add another piece of data
@@ -361,11 +358,11 @@ Partial Public Class MainForm
             If CurrentCell = CurrentLeft1K Then CCT1K_Error() : Exit Sub ' Buzz error
         End If
 
-        If SplitRight = Toggle Then ' The highlighted selection is the Right Split Average Row
+        If SplitRight Then ' The highlighted selection is the Right Split Average Row
             If CurrentCell = CurrentRight1KSplitLeft Or CurrentCell = CurrentRight1KSplitRight Then
                 ' Place Data
-                If CurrentRight1KDataSplitRightState = Toggle Then
-                    If CurrentRight1KDataSplitLeftState = Toggle Then
+                If CurrentRight1KDataSplitRightState Then
+                    If CurrentRight1KDataSplitLeftState Then
                         ' Buzz Error
                         OneK_Select_Error()
                     Else ' Can add another piece of data
@@ -477,7 +474,6 @@ Partial Public Class MainForm
     ''' flag, not the value, tells a real 0 dB from a missing one.
     ''' </summary>
     Private Sub Re_Calculate()
-        Dim Toggle As Boolean = True
 
         ' Calculate shift values
 
@@ -534,7 +530,7 @@ Partial Public Class MainForm
         ' Calculate age corrected values
         ' Age correction is current age minus baseline
         ' Left
-        If ShiftLeft2KDataState = Toggle Then
+        If ShiftLeft2KDataState Then
             ' Each reading has its own age correction taken off before subtracting. Example:
             ' current 35 with correction 10, baseline 20 with correction 5 gives 25 - 15 = 10.
             ' Indices 1 to 3 of CurrentAgeCorrection are left 2K, 3K and 4K, and 4 to 6 are the
@@ -546,7 +542,7 @@ Partial Public Class MainForm
             AgeCorrectedLeft2KDataState = False
         End If
 
-        If ShiftLeft3KDataState = Toggle Then
+        If ShiftLeft3KDataState Then
             Corrected(CorrectedLeft3K) = CShort(Current(CurrentLeft3KData) - CurrentAgeCorrection(2) - (Baseline(BaselineLeft3K) - LeftBaselineAgeCorrection(2)))
             AgeCorrectedLeft3KDataState = True
         Else
@@ -554,7 +550,7 @@ Partial Public Class MainForm
             AgeCorrectedLeft3KDataState = False
         End If
 
-        If ShiftLeft4KDataState = Toggle Then
+        If ShiftLeft4KDataState Then
             Corrected(CorrectedLeft4K) = CShort(Current(CurrentLeft4KData) - CurrentAgeCorrection(3) - (Baseline(BaselineLeft4K) - LeftBaselineAgeCorrection(3)))
             AgeCorrectedLeft4KDataState = True
         Else
@@ -563,7 +559,7 @@ Partial Public Class MainForm
         End If
 
         ' Right
-        If ShiftRight2KDataState = Toggle Then
+        If ShiftRight2KDataState Then
             ' Right ear uses CurrentAgeCorrection 4 to 6 but RightBaselineAgeCorrection 1 to 3.
             Corrected(CorrectedRight2K) = CShort(Current(CurrentRight2KData) - CurrentAgeCorrection(4) - (Baseline(BaselineRight2k) - RightBaselineAgeCorrection(1)))
             AgeCorrectedRight2KDataState = True
@@ -572,7 +568,7 @@ Partial Public Class MainForm
             AgeCorrectedRight2KDataState = False
         End If
 
-        If ShiftRight3KDataState = Toggle Then
+        If ShiftRight3KDataState Then
             Corrected(CorrectedRight3K) = CShort(Current(CurrentRight3KData) - CurrentAgeCorrection(5) - (Baseline(BaselineRight3K) - RightBaselineAgeCorrection(2)))
             AgeCorrectedRight3KDataState = True
         Else
@@ -580,7 +576,7 @@ Partial Public Class MainForm
             AgeCorrectedRight3KDataState = False
         End If
 
-        If ShiftRight4KDataState = Toggle Then
+        If ShiftRight4KDataState Then
             Corrected(CorrectedRight4K) = CShort(Current(CurrentRight4KData) - CurrentAgeCorrection(6) - (Baseline(BaselineRight4K) - RightBaselineAgeCorrection(3)))
             AgeCorrectedRight4KDataState = True
         Else
@@ -626,7 +622,7 @@ Partial Public Class MainForm
 
         ' Calculate Average Hearing Loss at 2k, 3k, and 4k
 
-        If CurrentLeft2KDataState = Toggle And CurrentLeft3KDataState = Toggle And CurrentLeft4KDataState = Toggle Then
+        If CurrentLeft2KDataState And CurrentLeft3KDataState And CurrentLeft4KDataState Then
             ' Calculate Average
             AverageHL(AverageHLLeft) = CDec((CShort((Current(CurrentLeft2KData) + Current(CurrentLeft3KData)) + Current(CurrentLeft4KData))) / 3)
             ' Average hearing loss uses only current values, so it needs no baseline. Example: 20,
@@ -638,7 +634,7 @@ Partial Public Class MainForm
             AverageHLLeftData = False
         End If
 
-        If CurrentRight2KDataState = Toggle And CurrentRight3KDataState = Toggle And CurrentRight4KDataState = Toggle Then
+        If CurrentRight2KDataState And CurrentRight3KDataState And CurrentRight4KDataState Then
             ' Calculate average
             AverageHL(AverageHLRight) = CDec((CShort((Current(CurrentRight2KData) + Current(CurrentRight3KData)) + Current(CurrentRight4KData))) / 3)
             AverageHLRightData = True
