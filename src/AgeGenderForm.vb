@@ -105,7 +105,7 @@ Partial Public Class AgeGenderForm
         End With
 
         '****************
-        'Left baseline fipuration combobox
+        'Left baseline age combobox
         '****************
         With LeftBaselineAgeComboBox
             .DataSource = dt2
@@ -129,7 +129,7 @@ Partial Public Class AgeGenderForm
         End With
 
         '****************
-        'Right baseline fipuration combobox
+        'Right baseline age combobox
         '****************
         With RightBaselineAgeComboBox
             .DataSource = dt3

@@ -1026,7 +1026,7 @@ Public Class Audiogram
 
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuFilePageSetup_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         PageSetupDialog1.PageSettings = PrintDocument1.DefaultPageSettings
 
         'display the page setup dialog

@@ -14,7 +14,7 @@ Partial Public Class CaseNotes
         InitializeComponent() 'Required by the Windows Form Designer
     End Sub
 
-    Private Sub Properties_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub CaseNotes_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If MainForm.CaseLocation IsNot Nothing Then
             CaseLocation.Text = MainForm.CaseLocation
         Else : CaseLocation.Text = "Untitled"

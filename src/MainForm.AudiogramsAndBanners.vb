@@ -174,7 +174,7 @@ Partial Public Class MainForm
                                     BaselineRight500DataState = False
                                 Case BaselineRight1K
                                     BaselineRight1KDataState = False
-                                Case BaselineRight2k
+                                Case BaselineRight2K
                                     BaselineRight2KDataState = False
                                 Case BaselineRight3K
                                     BaselineRight3KDataState = False
@@ -206,11 +206,11 @@ Partial Public Class MainForm
         ' Disabling the main form makes the owned age/gender form behave like a dialog while Show
         ' stays non-blocking. The Closing handler is attached before Show.
         Me.Enabled = False
-        Dim Oops As New AgeGenderForm
-        AddHandler Oops.Closing, AddressOf AgeGenderForm_Closing
-        AddOwnedForm(Oops)
+        Dim AgeGender As New AgeGenderForm
+        AddHandler AgeGender.Closing, AddressOf AgeGenderForm_Closing
+        AddOwnedForm(AgeGender)
 
-        Oops.Show()
+        AgeGender.Show()
 
     End Sub ' Displays Gender/Age selection form
 

@@ -14,13 +14,13 @@ Partial Public Class MainForm
 		Dim LoopIndex As Short
 		Dim Index As Short
 		Dim AuditoryStrings() As String
-		Dim ErrorInDataFile As Boolean
+		Dim FormatOk As Boolean
 		Dim temp As System.Exception
 
-		Dim LineNumberValue As Short
-		Dim TempLineNumberValue As Short
+		Dim NumberOfFrequencies As Short
+		Dim TempNumeric As Short
 
-		LineNumberValue = 7
+		NumberOfFrequencies = 7
 
 		' Index is the cell the context menu was opened on. It is shown as selected only after the
 		' file loads.
@@ -29,37 +29,36 @@ Partial Public Class MainForm
 		' pair moves down by one.
 		If SplitRight AndAlso Index > CurrentRight1KSplitLeft Then Index = CType(Index - 1, Short)
 
-		ErrorInDataFile = True
+		FormatOk = True
 		Open_Audiogram_File()
 		If FileOk = True Then
 			AuditoryStrings = GetFileContents(FileName, "").Split(",")
 			' An upper bound of 6 means exactly seven fields, one per frequency from 500 Hz to 8
-			' kHz. ErrorInDataFile reads the other way round: True lets the data load, and False
-			' shows message014.
-			If AuditoryStrings.GetUpperBound(0) <> LineNumberValue - 1 Then
-				ErrorInDataFile = False
+			' kHz.
+			If AuditoryStrings.GetUpperBound(0) <> NumberOfFrequencies - 1 Then
+				FormatOk = False
 			End If
 
 			' LoopIndex runs from 7 to 13, so LoopIndex - 7 walks fields 0 to 6 and LoopIndex + 1
 			' lands on the right-ear slots 8 to 14 of Current.
-			For LoopIndex = LineNumberValue To LineNumberValue + LineNumberValue - 1
-				If ErrorInDataFile = False Then Exit For
+			For LoopIndex = NumberOfFrequencies To NumberOfFrequencies + NumberOfFrequencies - 1
+				If FormatOk = False Then Exit For
 				Try
-					TempLineNumberValue = Short.Parse(AuditoryStrings(LoopIndex - LineNumberValue))
+					TempNumeric = Short.Parse(AuditoryStrings(LoopIndex - NumberOfFrequencies))
 				Catch temp
 					' Short.Parse accepts trailing whitespace, including CR and LF, so a number in
 					' the last field still parses. Only "NR" or an empty field that carries the
 					' line break (CR LF) that the writer ends the record with needs its own match here.
-					If AuditoryStrings(LoopIndex - LineNumberValue) <> "NR" And AuditoryStrings(LoopIndex - LineNumberValue) <> "NR" & vbCrLf And AuditoryStrings(LoopIndex - LineNumberValue) <> "" And AuditoryStrings(LoopIndex - LineNumberValue) <> vbCrLf Then
-						ErrorInDataFile = False
+					If AuditoryStrings(LoopIndex - NumberOfFrequencies) <> "NR" And AuditoryStrings(LoopIndex - NumberOfFrequencies) <> "NR" & vbCrLf And AuditoryStrings(LoopIndex - NumberOfFrequencies) <> "" And AuditoryStrings(LoopIndex - NumberOfFrequencies) <> vbCrLf Then
+						FormatOk = False
 						Exit For
 					Else
-						ErrorInDataFile = True
+						FormatOk = True
 					End If
 				End Try
 			Next LoopIndex
 
-			If ErrorInDataFile = False Then
+			If FormatOk = False Then
 				MessageBox.Show(message014)
 			Else
 
@@ -74,11 +73,11 @@ Partial Public Class MainForm
 				CurrentRight8KDataState = True
 
 				'displays the audiogram values on the PTA grid
-				For LoopIndex = LineNumberValue To LineNumberValue + LineNumberValue - 1
+				For LoopIndex = NumberOfFrequencies To NumberOfFrequencies + NumberOfFrequencies - 1
 					Try
-						Current(LoopIndex + 1) = Short.Parse(AuditoryStrings(LoopIndex - LineNumberValue))
+						Current(LoopIndex + 1) = Short.Parse(AuditoryStrings(LoopIndex - NumberOfFrequencies))
 					Catch temp
-						If AuditoryStrings(LoopIndex - LineNumberValue) = "NR" Or AuditoryStrings(LoopIndex - LineNumberValue) = "NR" & vbCrLf Then
+						If AuditoryStrings(LoopIndex - NumberOfFrequencies) = "NR" Or AuditoryStrings(LoopIndex - NumberOfFrequencies) = "NR" & vbCrLf Then
 							' A stored NR shows as 100 in the grid, the same value the No button
 							' stores when it records no response.
 							Current(LoopIndex + 1) = 100
@@ -174,16 +173,16 @@ Partial Public Class MainForm
 	End Sub
 
 	Private Sub Clear_Tally()
-		Dim Row As Short
+		Dim Column As Short
 
 		'tests (that) all the rows in the PTA answer tally
 		'sets all the PTA tally matrix values to zero
-		For Row = 1 To TallyTable.GetUpperBound(1)
+		For Column = 1 To TallyTable.GetUpperBound(1)
 			' Columns start at 1. Row 1 (Yes) and row 2 (No) are zeroed, and Update_Tally then
 			' redraws the grid.
-			TallyTable(1, Row) = 0
-			TallyTable(2, Row) = 0
-		Next Row
+			TallyTable(1, Column) = 0
+			TallyTable(2, Column) = 0
+		Next Column
 		Update_Tally()
 	End Sub
 
@@ -806,7 +805,7 @@ Partial Public Class MainForm
 						End If
 
 					Else
-						NR_Waring()
+						NR_Warning()
 						' HL is raised to 100 only so that Update_Current stores the no-response
 						' value. Afterwards HL is left at 90, whatever it was before.
 						HL = 100

@@ -356,98 +356,98 @@ Partial Public Class MainForm
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft500DataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineLeft1K
                 If BaselineLeft1KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft1KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineLeft2K
                 If BaselineLeft2KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft2KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineLeft3K
                 If BaselineLeft3KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft3KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineLeft4K
                 If BaselineLeft4KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft4KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineLeft6K
                 If BaselineLeft6KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft6KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineLeft8K
                 If BaselineLeft8KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineLeft8KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineRight500
                 If BaselineRight500DataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight500DataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineRight1K
                 If BaselineRight1KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight1KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
-            Case BaselineRight2k
+            Case BaselineRight2K
                 If BaselineRight2KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight2KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineRight3K
                 If BaselineRight3KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight3KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineRight4K
                 If BaselineRight4KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight4KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineRight6K
                 If BaselineRight6KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight6KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
             Case BaselineRight8K
                 If BaselineRight8KDataState = False Then
                     Baseline(BaselineEditIndex) = -10
                     BaselineRight8KDataState = True
 
-                    GoTo Label100
+                    GoTo Redisplay
                 End If
         End Select
         ' Values already at or above HLMax are left unchanged. A step that lands exactly on HLMax
@@ -457,7 +457,7 @@ Partial Public Class MainForm
             If Baseline(BaselineEditIndex) = HLMax Then Baseline(BaselineEditIndex) = 100
         End If
 
-Label100:
+Redisplay:
         Re_Calculate()
         Re_Display()
     End Sub
@@ -485,7 +485,7 @@ Label100:
                     BaselineRight500DataState = False
                 Case BaselineRight1K
                     BaselineRight1KDataState = False
-                Case BaselineRight2k
+                Case BaselineRight2K
                     BaselineRight2KDataState = False
                 Case BaselineRight3K
                     BaselineRight3KDataState = False
@@ -518,7 +518,7 @@ Label100:
     Private Sub CurrentLeftContextMenuOpenAudiogram_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CurrentLeftContextMenuOpenAudiogram.Click
         Dim G, Index As Short
         Dim Values() As String
-        Dim Value As Short, Count As Short = 7, Wave As Boolean = True
+        Dim Value As Short, Count As Short = 7, FormatOk As Boolean = True
 
         Index = CType(GetIndex(CurrentLeftContextMenu.SourceControl), Short)
 
@@ -535,12 +535,12 @@ Label100:
             Values = GetFileContents(FileName, "").Split(","c)
 
             'check file contents for proper format
-            If Values.GetUpperBound(0) <> Count - 1 Then Wave = False
+            If Values.GetUpperBound(0) <> Count - 1 Then FormatOk = False
 
             ' This first pass only validates. No state is touched until every field passes, so a
             ' rejected file leaves the current left row as it was.
             For G = 0 To Count - 1
-                If Wave = False Then Exit For
+                If FormatOk = False Then Exit For
                 Try
                     ' Short.Parse accepts trailing white space, so a last field ending in CR/LF
                     ' still parses as a number.
@@ -550,16 +550,16 @@ Label100:
                     ' without a trailing CR/LF. Anything else rejects the whole file.
                     If (StrComp(Values(G), "NR") <> 0) And (StrComp(Values(G), "NR" & vbCrLf) <> 0) And _
                     (StrComp(Values(G), "") <> 0) And (StrComp(Values(G), vbCrLf) <> 0) Then
-                        Wave = False
+                        FormatOk = False
                         Exit For
                     Else
-                        Wave = True
+                        FormatOk = True
                     End If
                 End Try
             Next
 
             'die if proper format not detected
-            If Wave = False Then
+            If FormatOk = False Then
                 MessageBox.Show(message014)
                 Exit Sub
             End If

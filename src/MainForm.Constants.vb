@@ -197,7 +197,7 @@ Partial Public Class MainForm
 
     Private BaselineRight500 As Short = 8
     Private BaselineRight1K As Short = 9
-    Private BaselineRight2k As Short = 10
+    Private BaselineRight2K As Short = 10
     Private BaselineRight3K As Short = 11
     Private BaselineRight4K As Short = 12
     Private BaselineRight6K As Short = 13

@@ -189,7 +189,7 @@ Partial Public Class MainForm
                         Else
                             BaselineLabel(cb).Text = ""
                         End If
-                    Case BaselineRight2k
+                    Case BaselineRight2K
                         If BaselineRight2KDataState Then
                             If Baseline(cb) > HLMax Then
                                 BaselineLabel(cb).Text = "NR"
@@ -658,22 +658,16 @@ Partial Public Class MainForm
     Private Sub Highlight_CurrentAgeCorrectionValue()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (CurrentAgeCorrectionValueLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(CurrentAgeCorrectionValueLabel(db)) Then
 
-                tempLabel = CurrentAgeCorrectionValueLabel(db)
-
                 Select Case db
                     Case 2, 3, 4, 7, 8, 9
-                        tempLabel.BackColor = Highlighter
+                        CurrentAgeCorrectionValueLabel(db).BackColor = Highlighter
                     Case 1, 5, 6, 10
-                        tempLabel.BackColor = ShadedOutColor
+                        CurrentAgeCorrectionValueLabel(db).BackColor = ShadedOutColor
                 End Select
-
-                ' This only clears the local reference. The label itself is unaffected.
-                tempLabel = Nothing
 
             End If
         Next db
@@ -699,21 +693,16 @@ Partial Public Class MainForm
     Private Sub Highlight_Baseline_AgeCorrections()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (BaselineAgeCorrectionValueLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(BaselineAgeCorrectionValueLabel(db)) Then
 
-                tempLabel = BaselineAgeCorrectionValueLabel(db)
-
                 Select Case db
                     Case 2, 3, 4, 7, 8, 9
-                        tempLabel.BackColor = Highlighter
+                        BaselineAgeCorrectionValueLabel(db).BackColor = Highlighter
                     Case 1, 5, 6, 10
-                        tempLabel.BackColor = ShadedOutColor
+                        BaselineAgeCorrectionValueLabel(db).BackColor = ShadedOutColor
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db
@@ -726,21 +715,16 @@ Partial Public Class MainForm
     Private Sub Highlight_Shift()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (ShiftLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(ShiftLabel(db)) Then
 
-                tempLabel = ShiftLabel(db)
-
                 Select Case db
                     Case 2, 3, 4, 7, 8, 9
-                        tempLabel.BackColor = Highlighter
+                        ShiftLabel(db).BackColor = Highlighter
                     Case 1, 5, 6, 10
-                        tempLabel.BackColor = ShadedOutColor
+                        ShiftLabel(db).BackColor = ShadedOutColor
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db
@@ -753,21 +737,16 @@ Partial Public Class MainForm
     Private Sub Highlight_STS()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (STSLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(STSLabel(db)) Then
 
-                tempLabel = STSLabel(db)
-
                 Select Case db
                     Case 1, 3, 4, 6
-                        tempLabel.BackColor = ShadedOutColor
+                        STSLabel(db).BackColor = ShadedOutColor
                     Case 2, 5
-                        tempLabel.BackColor = Highlighter
+                        STSLabel(db).BackColor = Highlighter
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db
@@ -781,21 +760,16 @@ Partial Public Class MainForm
     Private Sub Highlight_AverageHL()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (AverageHearingLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(AverageHearingLabel(db)) Then
 
-                tempLabel = AverageHearingLabel(db)
-
                 Select Case db
                     Case 1, 3, 4, 6
-                        tempLabel.BackColor = ShadedOutColor
+                        AverageHearingLabel(db).BackColor = ShadedOutColor
                     Case 2, 5
-                        tempLabel.BackColor = Highlighter
+                        AverageHearingLabel(db).BackColor = Highlighter
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db
@@ -809,21 +783,16 @@ Partial Public Class MainForm
     Private Sub Highlight_AgeCorrectedShift()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (AgeCorrectedLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(AgeCorrectedLabel(db)) Then
 
-                tempLabel = AgeCorrectedLabel(db)
-
                 Select Case db
                     Case 2, 3, 4, 7, 8, 9
-                        tempLabel.BackColor = Highlighter
+                        AgeCorrectedLabel(db).BackColor = Highlighter
                     Case 1, 5, 6, 10
-                        tempLabel.BackColor = ShadedOutColor
+                        AgeCorrectedLabel(db).BackColor = ShadedOutColor
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db
@@ -837,21 +806,16 @@ Partial Public Class MainForm
     Private Sub Highlight_AgeCorrectedSTS()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (AgeCorrectedSTSLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(AgeCorrectedSTSLabel(db)) Then
 
-                tempLabel = AgeCorrectedSTSLabel(db)
-
                 Select Case db
                     Case 1, 3, 4, 6
-                        tempLabel.BackColor = ShadedOutColor
+                        AgeCorrectedSTSLabel(db).BackColor = ShadedOutColor
                     Case 2, 5
-                        tempLabel.BackColor = Highlighter
+                        AgeCorrectedSTSLabel(db).BackColor = Highlighter
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db
@@ -924,20 +888,15 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_CurrentAgeCorrectionValue()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (CurrentAgeCorrectionValueLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(CurrentAgeCorrectionValueLabel(db)) Then
-                tempLabel = CurrentAgeCorrectionValueLabel(db)
-
                 Select Case db
                     Case 2, 3, 4, 7, 8, 9
-                        tempLabel.BackColor = CellColor
+                        CurrentAgeCorrectionValueLabel(db).BackColor = CellColor
                     Case 1, 5, 6, 10
-                        tempLabel.BackColor = ShadedOutColor
+                        CurrentAgeCorrectionValueLabel(db).BackColor = ShadedOutColor
                 End Select
-
-                tempLabel = Nothing
 
             End If
 
@@ -967,21 +926,16 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_Baseline_AgeCorrections()
 
         Dim db As Short
-        Dim tempLabel As Label
         For db = 1 To (BaselineAgeCorrectionValueLabel.GetUpperBound(0) - 1) Step 1
 
             If Not IsNothing(BaselineAgeCorrectionValueLabel(db)) Then
 
-                tempLabel = BaselineAgeCorrectionValueLabel(db)
-
                 Select Case db
                     Case 2, 3, 4, 7, 8, 9
-                        tempLabel.BackColor = CellColor
+                        BaselineAgeCorrectionValueLabel(db).BackColor = CellColor
                     Case 1, 5, 6, 10
-                        tempLabel.BackColor = ShadedOutColor
+                        BaselineAgeCorrectionValueLabel(db).BackColor = ShadedOutColor
                 End Select
-
-                tempLabel = Nothing
 
             End If
         Next db

@@ -90,7 +90,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub WriteconfigValues()
+    Private Sub WriteConfigValues()
 
         Config.SetOption("GettingStarted", ViewGettingStarted.ToString)
         Config.SetOption("HLStep", DecreaseLevelIncrement.ToString)

@@ -95,23 +95,23 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub Add_5_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles IncreaseLevelButton.MouseDown
+    Private Sub IncreaseLevelButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles IncreaseLevelButton.MouseDown
         IncreaseLevelButton.BackColor = IncreaseLevelButtonDownColor
     End Sub
 
-    Private Sub Add_5_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles IncreaseLevelButton.MouseUp
+    Private Sub IncreaseLevelButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles IncreaseLevelButton.MouseUp
         IncreaseLevelButton.BackColor = IncreaseLevelButtonUpColor
     End Sub
 
-    Private Sub Subtract_5_Button_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DecreaseLevelButton.MouseDown
+    Private Sub DecreaseLevelButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DecreaseLevelButton.MouseDown
         DecreaseLevelButton.BackColor = DecreaseLevelButtonDownColor
     End Sub
 
-    Private Sub Subtract_5_Button_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DecreaseLevelButton.MouseUp
+    Private Sub DecreaseLevelButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DecreaseLevelButton.MouseUp
         DecreaseLevelButton.BackColor = DecreaseLevelButtonUpColor
     End Sub
 
-    Private Sub NR_Waring()
+    Private Sub NR_Warning()
 
         Display_Message(message006)
 
@@ -302,7 +302,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_AgeCorrectionCharts.Click, Menu_View_OSHAAgeCorrectionCharts.Click
+    Private Sub Menu_Help_AgeCorrectionCharts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_AgeCorrectionCharts.Click, Menu_View_OSHAAgeCorrectionCharts.Click
         ' Menu_Help_AgeCorrectionCharts.Click
 
         Dim Temp As New Charts
@@ -322,7 +322,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_TELROMEXHelp.Click
+    Private Sub Menu_Help_TELROMEXHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Help_TELROMEXHelp.Click
         ' Menu_Help_TELROMEXHelp.Click
 
         Dim Temp As New Help
@@ -332,7 +332,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Settings_Preferences.Click
+    Private Sub Menu_Settings_Preferences_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Settings_Preferences.Click
         ' Menu_Settings_Preferences.Click
 
         Dim Temp As New Settings

@@ -328,7 +328,7 @@ Partial Public Class MainForm
     End If
 
 
-        WriteconfigValues()
+        WriteConfigValues()
         Config.Store()
         End
 

@@ -505,7 +505,7 @@ Partial Public Class MainForm
 
         ' Right
         If CurrentRight2KDataState And BaselineRight2KDataState Then
-            Shift(ShiftRight2K) = CShort(Current(CurrentRight2KData) - Baseline(BaselineRight2k))
+            Shift(ShiftRight2K) = CShort(Current(CurrentRight2KData) - Baseline(BaselineRight2K))
             ShiftRight2KDataState = True
         Else
             Shift(ShiftRight2K) = 0
@@ -561,7 +561,7 @@ Partial Public Class MainForm
         ' Right
         If ShiftRight2KDataState Then
             ' Right ear uses CurrentAgeCorrection 4 to 6 but RightBaselineAgeCorrection 1 to 3.
-            Corrected(CorrectedRight2K) = CShort(Current(CurrentRight2KData) - CurrentAgeCorrection(4) - (Baseline(BaselineRight2k) - RightBaselineAgeCorrection(1)))
+            Corrected(CorrectedRight2K) = CShort(Current(CurrentRight2KData) - CurrentAgeCorrection(4) - (Baseline(BaselineRight2K) - RightBaselineAgeCorrection(1)))
             AgeCorrectedRight2KDataState = True
         Else
             Corrected(CorrectedRight2K) = 0

@@ -10,7 +10,6 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_Shift()
 		
 		Dim i As Short
-		Dim CurrentLabel As System.Windows.Forms.Label
 		
 		' The loop starts at 1 and stops one short of the upper bound, so entry 0, the last entry
 		' and any index not listed below keep their colors. Entries that are Nothing are skipped.
@@ -18,19 +17,16 @@ Partial Public Class MainForm
 			
 			If Not IsNothing(ShiftLabel(i)) Then
 				
-				CurrentLabel = ShiftLabel(i)
 				Select Case i
 					' Cells 2 to 4 and 7 to 9 get the normal cell color; 1, 5, 6 and 10 are shaded
 					' out.
 					Case 2, 3, 4, 7, 8, 9
-						CurrentLabel.BackColor = CellColor
+						ShiftLabel(i).BackColor = CellColor
 						
 					Case 1, 5, 6, 10
-						CurrentLabel.BackColor = ShadedOutColor
+						ShiftLabel(i).BackColor = ShadedOutColor
 						
 				End Select
-				
-				CurrentLabel = Nothing
 				
 			End If
 			
@@ -44,7 +40,6 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_STS()
 		
 		Dim i As Short
-		Dim CurrentLabel As System.Windows.Forms.Label
 		
 		' Same bounds as the shift table: entry 0 and the last entry are not touched. Only 2 and 5
 		' get the normal color.
@@ -52,18 +47,15 @@ Partial Public Class MainForm
 			
 			If Not IsNothing(STSLabel(i)) Then
 				
-				CurrentLabel = STSLabel(i)
 				Select Case i
 					
 					Case 2, 5
-						CurrentLabel.BackColor = CellColor
+						STSLabel(i).BackColor = CellColor
 						
 					Case 1, 3, 4, 6
-						CurrentLabel.BackColor = ShadedOutColor
+						STSLabel(i).BackColor = ShadedOutColor
 						
 				End Select
-				
-				CurrentLabel = Nothing
 			End If
 		Next 
 		
@@ -77,25 +69,21 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_AverageHL()
 		
 		Dim i As Short
-		Dim CurrentLabel As System.Windows.Forms.Label
 		
 		' Same bounds and color pattern as the STS table.
 		For i = 1 To AverageHearingLabel.GetUpperBound(0) - 1
 			
 			If Not IsNothing(AverageHearingLabel(i)) Then
 				
-				CurrentLabel = AverageHearingLabel(i)
 				Select Case i
 					
 					Case 2, 5
-						CurrentLabel.BackColor = CellColor
+						AverageHearingLabel(i).BackColor = CellColor
 						
 					Case 1, 3, 4, 6
-						CurrentLabel.BackColor = ShadedOutColor
+						AverageHearingLabel(i).BackColor = ShadedOutColor
 						
 				End Select
-				
-				CurrentLabel = Nothing
 			End If
 			
 		Next 
@@ -110,24 +98,20 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_AgeCorrectedShift()
 		
 		Dim i As Short
-		Dim CurrentLabel As System.Windows.Forms.Label
 		
 		' Same bounds and color pattern as the shift table.
 		For i = 1 To AgeCorrectedLabel.GetUpperBound(0) - 1
 			
 			If Not IsNothing(AgeCorrectedLabel(i)) Then
 				
-				CurrentLabel = AgeCorrectedLabel(i)
 				Select Case i
 					Case 2, 3, 4, 7, 8, 9
-						CurrentLabel.BackColor = CellColor
+						AgeCorrectedLabel(i).BackColor = CellColor
 						
 					Case 1, 5, 6, 10
-						CurrentLabel.BackColor = ShadedOutColor
+						AgeCorrectedLabel(i).BackColor = ShadedOutColor
 						
 				End Select
-				
-				CurrentLabel = Nothing
 				
 			End If
 		Next 
@@ -142,25 +126,21 @@ Partial Public Class MainForm
     Private Sub Un_Highlight_AgeCorrectedSTS()
 		
 		Dim i As Short
-		Dim CurrentLabel As System.Windows.Forms.Label
 		
 		' Same bounds and color pattern as the STS table.
 		For i = 1 To AgeCorrectedSTSLabel.GetUpperBound(0) - 1
 			
 			If Not IsNothing(AgeCorrectedSTSLabel(i)) Then
 				
-				CurrentLabel = AgeCorrectedSTSLabel(i)
 				Select Case i
 					
 					Case 2, 5
-						CurrentLabel.BackColor = CellColor
+						AgeCorrectedSTSLabel(i).BackColor = CellColor
 						
 					Case 1, 3, 4, 6
-						CurrentLabel.BackColor = ShadedOutColor
+						AgeCorrectedSTSLabel(i).BackColor = ShadedOutColor
 						
 				End Select
-				
-				CurrentLabel = Nothing
 				
 			End If
 		Next 

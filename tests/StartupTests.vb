@@ -36,7 +36,7 @@ Public Class StartupTests
         Prefs.SettingsCancelButton.PerformClick()
         Assert.Equal(10, MainForm.DecreaseLevelIncrement)
         ' What File > Exit does before it ends the process.
-        CallPrivate(Main, "WriteconfigValues")
+        CallPrivate(Main, "WriteConfigValues")
         Config.Store()
         Assert.Contains("HLStep=10", File.ReadAllText("TELROMEX.cfg"))
         MainForm.DecreaseLevelIncrement = 5
