@@ -86,13 +86,13 @@ Partial Public Class MainForm
 							' save writes an empty field back for that frequency.
 							Current(LoopIndex + 1) = 0
 							Select Case LoopIndex + 1
-								Case 8 : CurrentRight500DataState = False
-								Case 9 : CurrentRight1KDataState = False
-								Case 10 : CurrentRight2KDataState = False
-								Case 11 : CurrentRight3KDataState = False
-								Case 12 : CurrentRight4KDataState = False
-								Case 13 : CurrentRight6KDataState = False
-								Case 14 : CurrentRight8KDataState = False
+								Case CurrentRight500Data : CurrentRight500DataState = False
+								Case CurrentRight1KData : CurrentRight1KDataState = False
+								Case CurrentRight2KData : CurrentRight2KDataState = False
+								Case CurrentRight3KData : CurrentRight3KDataState = False
+								Case CurrentRight4KData : CurrentRight4KDataState = False
+								Case CurrentRight6KData : CurrentRight6KDataState = False
+								Case CurrentRight8KData : CurrentRight8KDataState = False
 							End Select
 						End If
 
@@ -242,7 +242,7 @@ Partial Public Class MainForm
 					If Current(CurrentLeft500Data) > HLMax Then
 						DataString = "NR"
 					Else
-						DataString = CStr(Current(1))
+						DataString = CStr(Current(CurrentLeft500Data))
 					End If
 				Else
 					DataString = ""
@@ -585,7 +585,7 @@ Partial Public Class MainForm
 			Timer1.Start()
 
 			'tests that the current HL level is the highest and if so then show the MaxOutLabel (This allows a tone to be played when cell is highest HL level)
-			If Level_Label.Tag = 21 Then
+			If Level_Label.Tag = TallyTableColumns Then
 				MaxOutLabel.Show()
 			End If
 
@@ -810,7 +810,7 @@ Partial Public Class MainForm
 						' value. Afterwards HL is left at 90, whatever it was before.
 						HL = 100
 						Update_Current()
-						HL = 90
+						HL = NR_Level
 					End If
 				End If
 

@@ -353,98 +353,98 @@ Partial Public Class MainForm
         Select Case BaselineEditIndex
             Case BaselineLeft500
                 If BaselineLeft500DataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft500DataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineLeft1K
                 If BaselineLeft1KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft1KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineLeft2K
                 If BaselineLeft2KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft2KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineLeft3K
                 If BaselineLeft3KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft3KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineLeft4K
                 If BaselineLeft4KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft4KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineLeft6K
                 If BaselineLeft6KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft6KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineLeft8K
                 If BaselineLeft8KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineLeft8KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight500
                 If BaselineRight500DataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight500DataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight1K
                 If BaselineRight1KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight1KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight2K
                 If BaselineRight2KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight2KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight3K
                 If BaselineRight3KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight3KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight4K
                 If BaselineRight4KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight4KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight6K
                 If BaselineRight6KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight6KDataState = True
 
                     GoTo Redisplay
                 End If
             Case BaselineRight8K
                 If BaselineRight8KDataState = False Then
-                    Baseline(BaselineEditIndex) = -10
+                    Baseline(BaselineEditIndex) = HLMin
                     BaselineRight8KDataState = True
 
                     GoTo Redisplay
@@ -453,7 +453,7 @@ Partial Public Class MainForm
         ' Values already at or above HLMax are left unchanged. A step that lands exactly on HLMax
         ' is stored as 100 instead.
         If Baseline(BaselineEditIndex) < HLMax Then
-            Baseline(BaselineEditIndex) = CType(Baseline(BaselineEditIndex) + BaselineIncrement, Short)
+            Baseline(BaselineEditIndex) = Baseline(BaselineEditIndex) + BaselineIncrement
             If Baseline(BaselineEditIndex) = HLMax Then Baseline(BaselineEditIndex) = 100
         End If
 
@@ -504,7 +504,7 @@ Redisplay:
             If Baseline(BaselineEditIndex) = 100 Then
                 Baseline(BaselineEditIndex) = CType(Baseline(BaselineEditIndex) - 10, Short)
             Else
-                Baseline(BaselineEditIndex) = CType(Baseline(BaselineEditIndex) - BaselineIncrement, Short)
+                Baseline(BaselineEditIndex) = Baseline(BaselineEditIndex) - BaselineIncrement
             End If
         End If
 
@@ -588,19 +588,19 @@ Redisplay:
                         ' Field G lands in Current(G + 1). The array is 1-based here: positions 1
                         ' to 7 are 500, 1K, 2K, 3K, 4K, 6K and 8K.
                         Select Case G + 1
-                            Case 1
+                            Case CurrentLeft500Data
                                 CurrentLeft500DataState = False
-                            Case 2
+                            Case CurrentLeft1KData
                                 CurrentLeft1KDataState = False
-                            Case 3
+                            Case CurrentLeft2KData
                                 CurrentLeft2KDataState = False
-                            Case 4
+                            Case CurrentLeft3KData
                                 CurrentLeft3KDataState = False
-                            Case 5
+                            Case CurrentLeft4KData
                                 CurrentLeft4KDataState = False
-                            Case 6
+                            Case CurrentLeft6KData
                                 CurrentLeft6KDataState = False
-                            Case 7
+                            Case CurrentLeft8KData
                                 CurrentLeft8KDataState = False
                         End Select
                     End If

@@ -635,12 +635,12 @@ Partial Public Class MainForm
             ' Widths match the frequency row, so each baseline cell lines up under its frequency.
             If i = Left1K Or i = Right1K Then
 
-                BaselineLabel(i).Width = CInt(ExtendedWidth)
+                BaselineLabel(i).Width = ExtendedWidth
                 Temp += ExtendedWidth
 
             Else
 
-                BaselineLabel(i).Width = CInt(DataCellWidth)
+                BaselineLabel(i).Width = DataCellWidth
                 Temp += DataCellWidth
 
             End If
@@ -760,7 +760,7 @@ Partial Public Class MainForm
 
                     Case 2, 3, 4, 7, 8, 9
 
-                        .Width = CInt(DataCellWidth)
+                        .Width = DataCellWidth
                         Temp += DataCellWidth
 
                     Case 5, 10

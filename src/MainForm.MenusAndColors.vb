@@ -293,7 +293,7 @@ Partial Public Class MainForm
         MaxOutLabel.AutoSize = True
         MaxOutLabel.Text = "Max Output Range Of This Audiometer"
         MaxOutLabel.BorderStyle = BorderStyle.Fixed3D
-        MaxOutLabel.BackColor = Color.FromArgb(213, 208, 200)
+        MaxOutLabel.BackColor = BackgroundColor
         ' The label is centred on the form using its size after AutoSize has measured the text.
         ' For example, a form width of 800 and a label width of 200 give x = 300.
         MaxOutLabel.Location = New Point((Me.Width - MaxOutLabel.Width) / 2, (Me.Height - MaxOutLabel.Height) / 2)
@@ -832,7 +832,7 @@ Partial Public Class MainForm
 
         ' Corrections must be reloaded before Re_Calculate so that shifts use the ages just
         ' entered. Passing False selects the male table.
-        Load_Correction_Arrays(CBool(GenderState), CShort(CurrentAge), CShort(LeftBaselineAge), CShort(RightBaselineAge))
+        Load_Correction_Arrays(CBool(GenderState), CurrentAge, LeftBaselineAge, RightBaselineAge)
         ' Recalculation comes before the redraw so the rows display the new corrected values.
         Re_Calculate()
         Re_Draw_Rows()

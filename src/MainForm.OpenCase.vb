@@ -68,10 +68,10 @@ Partial Public Class MainForm
         LeftSelected = CType(ht.Item("LeftSelected"), Boolean)
         RightSelected = CType(ht.Item("RightSelected"), Boolean)
 
-        LeftCurrentModificationState = CType(ht.Item("LeftCurrentModificationState"), Object)
-        RightCurrentModificationState = CType(ht.Item("RightCurrentModificationState"), Object)
-        LeftBaselineModificationState = CType(ht.Item("LeftBaselineModificationState"), Object)
-        RightBaselineModificationState = CType(ht.Item("RightBaselineModificationState"), Object)
+        LeftCurrentModificationState = ht.Item("LeftCurrentModificationState")
+        RightCurrentModificationState = ht.Item("RightCurrentModificationState")
+        LeftBaselineModificationState = ht.Item("LeftBaselineModificationState")
+        RightBaselineModificationState = ht.Item("RightBaselineModificationState")
         SplitLeft = CType(ht.Item("SplitLeft"), Boolean)
         SplitRight = CType(ht.Item("SplitRight"), Boolean)
 

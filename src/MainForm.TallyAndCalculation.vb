@@ -20,7 +20,7 @@ Partial Public Class MainForm
     Private Sub Build_Tally_Table(ByVal Left As Short, ByVal Top As Short)
         Dim Column As Int32
         Dim CellLeft As Integer = Left
-        Dim Value As Int32 = -10
+        Dim Value As Int32 = HLMin
 
         TallyTableFrame = New Panel
         ' The frame starts half a cell below Top, and its height of 3.6 cells leaves room for the
@@ -481,14 +481,14 @@ Partial Public Class MainForm
         If CurrentLeft2KDataState And BaselineLeft2KDataState Then
             ' A shift needs both a current and a baseline value. Example: current 35 minus
             ' baseline 20 gives 15.
-            Shift(ShiftLeft2K) = CShort(Current(CurrentLeft2KData) - Baseline(BaselineLeft2K))
+            Shift(ShiftLeft2K) = Current(CurrentLeft2KData) - Baseline(BaselineLeft2K)
             ShiftLeft2KDataState = True
         Else
             Shift(ShiftLeft2K) = 0
             ShiftLeft2KDataState = False
         End If
         If CurrentLeft3KDataState And BaselineLeft3KDataState Then
-            Shift(ShiftLeft3K) = CShort(Current(CurrentLeft3KData) - Baseline(BaselineLeft3K))
+            Shift(ShiftLeft3K) = Current(CurrentLeft3KData) - Baseline(BaselineLeft3K)
             ShiftLeft3KDataState = True
         Else
             Shift(ShiftLeft3K) = 0
@@ -496,7 +496,7 @@ Partial Public Class MainForm
         End If
 
         If CurrentLeft4KDataState And BaselineLeft4KDataState Then
-            Shift(ShiftLeft4K) = CShort(Current(CurrentLeft4KData) - Baseline(BaselineLeft4K))
+            Shift(ShiftLeft4K) = Current(CurrentLeft4KData) - Baseline(BaselineLeft4K)
             ShiftLeft4KDataState = True
         Else
             Shift(ShiftLeft4K) = 0
@@ -505,14 +505,14 @@ Partial Public Class MainForm
 
         ' Right
         If CurrentRight2KDataState And BaselineRight2KDataState Then
-            Shift(ShiftRight2K) = CShort(Current(CurrentRight2KData) - Baseline(BaselineRight2K))
+            Shift(ShiftRight2K) = Current(CurrentRight2KData) - Baseline(BaselineRight2K)
             ShiftRight2KDataState = True
         Else
             Shift(ShiftRight2K) = 0
             ShiftRight2KDataState = False
         End If
         If CurrentRight3KDataState And BaselineRight3KDataState Then
-            Shift(ShiftRight3K) = CShort(Current(CurrentRight3KData) - Baseline(BaselineRight3K))
+            Shift(ShiftRight3K) = Current(CurrentRight3KData) - Baseline(BaselineRight3K)
             ShiftRight3KDataState = True
         Else
             Shift(ShiftRight3K) = 0
@@ -520,7 +520,7 @@ Partial Public Class MainForm
         End If
 
         If CurrentRight4KDataState And BaselineRight4KDataState Then
-            Shift(ShiftRight4K) = CShort(Current(CurrentRight4KData) - Baseline(BaselineRight4K))
+            Shift(ShiftRight4K) = Current(CurrentRight4KData) - Baseline(BaselineRight4K)
             ShiftRight4KDataState = True
         Else
             Shift(ShiftRight4K) = 0
@@ -589,7 +589,7 @@ Partial Public Class MainForm
         If ShiftLeft2KDataState And ShiftLeft3KDataState And ShiftLeft4KDataState Then
             ' STS is the mean shift over 2K, 3K and 4K, set only when all three exist. Example:
             ' 10, 10 and 15 give 35 / 3, about 11.67, kept as Decimal and not rounded.
-            STS(STSLeft) = CDec((CShort((Shift(ShiftLeft2K) + Shift(ShiftLeft3K)) + Shift(ShiftLeft4K))) / 3)
+            STS(STSLeft) = CDec((Shift(ShiftLeft2K) + Shift(ShiftLeft3K) + Shift(ShiftLeft4K)) / 3)
             STSLeftDataState = True
         Else
             STS(STSLeft) = 0D
@@ -597,7 +597,7 @@ Partial Public Class MainForm
         End If
 
         If ShiftRight2KDataState And ShiftRight3KDataState And ShiftRight4KDataState Then
-            STS(STSRight) = CDec((CShort((Shift(ShiftRight2K) + Shift(ShiftRight3K)) + Shift(ShiftRight4K))) / 3)
+            STS(STSRight) = CDec((Shift(ShiftRight2K) + Shift(ShiftRight3K) + Shift(ShiftRight4K)) / 3)
             STSRightDataState = True
         Else
             STS(STSRight) = 0D
@@ -605,7 +605,7 @@ Partial Public Class MainForm
         End If
 
         If AgeCorrectedLeft2KDataState And AgeCorrectedLeft3KDataState And AgeCorrectedLeft4KDataState Then
-            AgeCorrectedSTS(AgeCorrectedSTSLeft) = CDec((CShort((Corrected(CorrectedLeft2K) + Corrected(CorrectedLeft3K)) + Corrected(CorrectedLeft4K))) / 3)
+            AgeCorrectedSTS(AgeCorrectedSTSLeft) = CDec((Corrected(CorrectedLeft2K) + Corrected(CorrectedLeft3K) + Corrected(CorrectedLeft4K)) / 3)
             AgeCorrectedSTSLeftDataState = True
         Else
             AgeCorrectedSTS(AgeCorrectedSTSLeft) = 0D
@@ -613,7 +613,7 @@ Partial Public Class MainForm
         End If
 
         If AgeCorrectedRight2KDataState And AgeCorrectedRight3KDataState And AgeCorrectedRight4KDataState Then
-            AgeCorrectedSTS(AgeCorrectedSTSRight) = CDec((CShort((Corrected(CorrectedRight2K) + Corrected(CorrectedRight3K)) + Corrected(CorrectedRight4K))) / 3)
+            AgeCorrectedSTS(AgeCorrectedSTSRight) = CDec((Corrected(CorrectedRight2K) + Corrected(CorrectedRight3K) + Corrected(CorrectedRight4K)) / 3)
             AgeCorrectedSTSRightDataState = True
         Else
             AgeCorrectedSTS(AgeCorrectedSTSRight) = 0D
@@ -624,7 +624,7 @@ Partial Public Class MainForm
 
         If CurrentLeft2KDataState And CurrentLeft3KDataState And CurrentLeft4KDataState Then
             ' Calculate Average
-            AverageHL(AverageHLLeft) = CDec((CShort((Current(CurrentLeft2KData) + Current(CurrentLeft3KData)) + Current(CurrentLeft4KData))) / 3)
+            AverageHL(AverageHLLeft) = CDec((Current(CurrentLeft2KData) + Current(CurrentLeft3KData) + Current(CurrentLeft4KData)) / 3)
             ' Average hearing loss uses only current values, so it needs no baseline. Example: 20,
             ' 30 and 40 give 30.
             AverageHLLeftData = True
@@ -636,7 +636,7 @@ Partial Public Class MainForm
 
         If CurrentRight2KDataState And CurrentRight3KDataState And CurrentRight4KDataState Then
             ' Calculate average
-            AverageHL(AverageHLRight) = CDec((CShort((Current(CurrentRight2KData) + Current(CurrentRight3KData)) + Current(CurrentRight4KData))) / 3)
+            AverageHL(AverageHLRight) = CDec((Current(CurrentRight2KData) + Current(CurrentRight3KData) + Current(CurrentRight4KData)) / 3)
             AverageHLRightData = True
         Else
             ' Clear Average
