@@ -12,9 +12,9 @@ Partial Public Class AgeGenderForm
     ''' Each combo box gets its own table; combo boxes on one form bound to the same table would
     ''' share a binding position, so picking an age in one would move the others.
     ''' </summary>
-    Private dt1 As New DataTable
-    Private dt2 As New DataTable
-    Private dt3 As New DataTable
+    Private CurrentAgeTable As New DataTable
+    Private LeftBaselineAgeTable As New DataTable
+    Private RightBaselineAgeTable As New DataTable
     Private ReferenceAge As Short
     ''' <summary>
     ''' Setting SameCheckBox.Checked, in the designer and during Load, raises CheckStateChanged;
@@ -36,46 +36,46 @@ Partial Public Class AgeGenderForm
         '****************
         'set up current age combobox
         '****************
-        dt1.Columns.Add("Description", GetType(String))
-        dt2.Columns.Add("Description", GetType(String))
-        dt3.Columns.Add("Description", GetType(String))
-        dt1.Columns.Add("Code", GetType(String))
-        dt2.Columns.Add("Code", GetType(String))
-        dt3.Columns.Add("Code", GetType(String))
+        CurrentAgeTable.Columns.Add("Description", GetType(String))
+        LeftBaselineAgeTable.Columns.Add("Description", GetType(String))
+        RightBaselineAgeTable.Columns.Add("Description", GetType(String))
+        CurrentAgeTable.Columns.Add("Code", GetType(String))
+        LeftBaselineAgeTable.Columns.Add("Code", GetType(String))
+        RightBaselineAgeTable.Columns.Add("Code", GetType(String))
 
-        With dt1.Rows
+        With CurrentAgeTable.Rows
             ' Each table has 41 rows in display order: index 0 is code 20 (any age up to 20), 1 to
             ' 39 are 21 to 59, and 40 is code 60 (any age from 60).
             .Add(New Object() {"<=20", 20})
         End With
-        With dt2.Rows
+        With LeftBaselineAgeTable.Rows
             .Add(New Object() {"<=20", 20})
         End With
-        With dt3.Rows
+        With RightBaselineAgeTable.Rows
             .Add(New Object() {"<=20", 20})
         End With
 
         For I = 21 To 59
-            With dt1.Rows
+            With CurrentAgeTable.Rows
                 .Add(New Object() {I, I})
             End With
-            With dt2.Rows
+            With LeftBaselineAgeTable.Rows
                 .Add(New Object() {I, I})
             End With
-            With dt3.Rows
+            With RightBaselineAgeTable.Rows
                 .Add(New Object() {I, I})
             End With
         Next I
 
-        With dt1.Rows
+        With CurrentAgeTable.Rows
             .Add(New Object() {">=60", 60})
         End With
 
-        With dt2.Rows
+        With LeftBaselineAgeTable.Rows
             .Add(New Object() {">=60", 60})
         End With
 
-        With dt3.Rows
+        With RightBaselineAgeTable.Rows
             .Add(New Object() {">=60", 60})
         End With
 
@@ -83,7 +83,7 @@ Partial Public Class AgeGenderForm
         'current age combobox
         '****************
         With CurrentAgeComboBox
-            .DataSource = dt1
+            .DataSource = CurrentAgeTable
             .DisplayMember = "Description"
             .ValueMember = "Code"
             If MainForm.GenderAgeSelected = False Then
@@ -108,7 +108,7 @@ Partial Public Class AgeGenderForm
         'Left baseline age combobox
         '****************
         With LeftBaselineAgeComboBox
-            .DataSource = dt2
+            .DataSource = LeftBaselineAgeTable
             .DisplayMember = "Description"
             .ValueMember = "Code"
             ' A new case with no saved ages starts at "<=20".
@@ -132,7 +132,7 @@ Partial Public Class AgeGenderForm
         'Right baseline age combobox
         '****************
         With RightBaselineAgeComboBox
-            .DataSource = dt3
+            .DataSource = RightBaselineAgeTable
             .DisplayMember = "Description"
             .ValueMember = "Code"
             If MainForm.GenderAgeSelected = False Then
@@ -223,15 +223,15 @@ Partial Public Class AgeGenderForm
         MainForm.GenderState = CShort(FemaleRadioButton.Checked) 'will assign 0 or -1
         ' Rows are read by SelectedIndex, so the tables must stay unsorted and in step with the
         ' lists. Code is stored as text and converted back to a number here.
-        MainForm.CurrentAge = CShort(Int(dt1.Rows(CurrentAgeComboBox.SelectedIndex)("code")))
+        MainForm.CurrentAge = CShort(Int(CurrentAgeTable.Rows(CurrentAgeComboBox.SelectedIndex)("code")))
         If SameCheckBox.Checked Then
             MainForm.SameEarBaselineState = True
-            MainForm.LeftBaselineAge = CShort(Int(dt2.Rows(LeftBaselineAgeComboBox.SelectedIndex)("code")))
+            MainForm.LeftBaselineAge = CShort(Int(LeftBaselineAgeTable.Rows(LeftBaselineAgeComboBox.SelectedIndex)("code")))
             MainForm.RightBaselineAge = MainForm.LeftBaselineAge
         Else
             MainForm.SameEarBaselineState = False
-            MainForm.LeftBaselineAge = CShort(Int(dt2.Rows(LeftBaselineAgeComboBox.SelectedIndex)("code")))
-            MainForm.RightBaselineAge = CShort(Int(dt3.Rows(RightBaselineAgeComboBox.SelectedIndex)("code")))
+            MainForm.LeftBaselineAge = CShort(Int(LeftBaselineAgeTable.Rows(LeftBaselineAgeComboBox.SelectedIndex)("code")))
+            MainForm.RightBaselineAge = CShort(Int(RightBaselineAgeTable.Rows(RightBaselineAgeComboBox.SelectedIndex)("code")))
         End If
         MainForm.GenderAgeSelected = True
         MainForm.CaseEdited = True

@@ -904,19 +904,9 @@ Public Class Audiogram
         Dim hBmp As Integer
         Dim hBmpPrev As Integer
 
-        Dim pDisplay As String
-        Dim pDriver As String
-        Dim pOutput As String
-        Dim pInitData As String
-
         Dim Bmp As Bitmap
 
-        pDisplay = "DISPLAY"
-        pDriver = ""
-        pOutput = ""
-        pInitData = ""
-
-        hSrcDC = CreateDC(pDisplay, pDriver, pOutput, pInitData)
+        hSrcDC = CreateDC("DISPLAY", "", "", "")
         If hSrcDC Then
 
             hDestDC = CreateCompatibleDC(hSrcDC)

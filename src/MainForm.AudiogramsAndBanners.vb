@@ -11,7 +11,6 @@ Partial Public Class MainForm
 #Region " Menu Items "
     Private Sub BaselineLeftContextMenuOpenAudiogram_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BaselineLeftContextMenuOpenAudiogram.Click
         Dim FileContentsString As String
-        Dim F As Short
         Dim TempParsed() As String
         Dim TempNumeric As Short
         Dim FormatOk As Boolean
@@ -112,14 +111,11 @@ Partial Public Class MainForm
 
     Private Sub BaselineRightContextMenuOpenAudiogram_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BaselineRightContextMenuOpenAudiogram.Click
         Dim FileContentsString As String
-        Dim F As Short
         Dim TempParsed() As String
         Dim TempNumeric As Short
         Dim FormatOk As Boolean
         Const RightIndex As Short = 14
         Const LeftIndex As Integer = 7
-
-        Const NumberOfFrequencies As Short = RightIndex - LeftIndex
 
         Dim I As Short
 
@@ -289,7 +285,7 @@ Partial Public Class MainForm
                     hPtr = New IntPtr(hMemBmp)
                     ' FromHbitmap builds a separate GDI+ image, so the GDI bitmap can be released
                     ' on the next line.
-                    dimBitmap = dimBitmap.FromHbitmap(hPtr)
+                    dimBitmap = Image.FromHbitmap(hPtr)
                     ' SelectObject puts the original bitmap back and returns the memory bitmap,
                     ' which DeleteObject then frees; a GDI bitmap still selected into a DC is not
                     ' deleted.

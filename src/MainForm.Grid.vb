@@ -194,30 +194,30 @@ Partial Public Class MainForm
 
     Private Sub Build_Frequency_Row(ByVal Left As Short, ByVal Top As Short)
 
-        Dim Temp As Short = Left
+        Dim CellLeft As Short = Left
 
         Add_Row_Button(FrequencyButton, Top, "Frequency(Hz)")
         AddHandler FrequencyButton.Click, AddressOf FrequencyButton_MouseClick
 
-        Temp = CShort(Left + HeaderCellWidth)
+        CellLeft = CShort(Left + HeaderCellWidth)
 
         For i As Short = 1 To FrequencyColumns
 
             FrequencyLabel(i) = New System.Windows.Forms.Label
-            FrequencyLabel(i).Location = New System.Drawing.Point(Temp, Top)
+            FrequencyLabel(i).Location = New System.Drawing.Point(CellLeft, Top)
             Me.Controls.Add(FrequencyLabel(i))
 
             ' The two 1k columns are wider than the others. Every later column shifts right by the
-            ' extra width, because Temp accumulates.
+            ' extra width, because CellLeft accumulates.
             If i = Left1K Or i = Right1K Then
 
                 FrequencyLabel(i).Width = ExtendedWidth
-                Temp += ExtendedWidth
+                CellLeft += ExtendedWidth
 
             Else
 
                 FrequencyLabel(i).Width = DataCellWidth
-                Temp += DataCellWidth
+                CellLeft += DataCellWidth
 
             End If
 
@@ -248,7 +248,7 @@ Partial Public Class MainForm
 
     Private Sub Build_Current_Row(ByVal Left As Short, ByVal Top As Short)
 
-        Dim Temp As Integer = Left
+        Dim CellLeft As Integer = Left
         ' When a side is split, its 1k reading gets two cells, so the cell count is CurrentColumns
         ' plus one per split side.
         Dim UB As Short = CShort(RedimCurrentLabel())
@@ -258,12 +258,12 @@ Partial Public Class MainForm
         Add_Row_Button(CurrentButton, Top, "Current")
         AddHandler CurrentButton.Click, AddressOf CurrentButton_MouseClick
 
-        Temp = Left + HeaderCellWidth
+        CellLeft = Left + HeaderCellWidth
 
         For i As Integer = 1 To UB
 
             CurrentLabel(i) = New System.Windows.Forms.Label
-            CurrentLabel(i).Location = New System.Drawing.Point(Temp, Top)
+            CurrentLabel(i).Location = New System.Drawing.Point(CellLeft, Top)
             Me.Controls.Add(CurrentLabel(i))
 
             With CurrentLabel(i)
@@ -536,7 +536,7 @@ Partial Public Class MainForm
 
                 ' The width is set inside the Select Case above, so the next cell's position is
                 ' only correct after that runs.
-                Temp += .Width
+                CellLeft += .Width
                 .Text = ""
 
             End With
@@ -607,17 +607,17 @@ Partial Public Class MainForm
 
     Private Sub Build_Baseline_Row(ByVal Left As Short, ByVal Top As Short)
 
-        Dim Temp As Integer = Left
+        Dim CellLeft As Integer = Left
 
         Add_Row_Button(BaselineButton, Top, "Baseline")
         AddHandler BaselineButton.Click, AddressOf BaselineButton_MouseClick
 
-        Temp = Left + HeaderCellWidth
+        CellLeft = Left + HeaderCellWidth
 
         For i As Integer = 1 To BaselineColumns
 
             BaselineLabel(i) = New System.Windows.Forms.Label
-            BaselineLabel(i).Location = New System.Drawing.Point(Temp, Top)
+            BaselineLabel(i).Location = New System.Drawing.Point(CellLeft, Top)
             Me.Controls.Add(BaselineLabel(i))
 
             ' The first half of the cells gets the left ear menu and the rest the right ear menu,
@@ -636,12 +636,12 @@ Partial Public Class MainForm
             If i = Left1K Or i = Right1K Then
 
                 BaselineLabel(i).Width = ExtendedWidth
-                Temp += ExtendedWidth
+                CellLeft += ExtendedWidth
 
             Else
 
                 BaselineLabel(i).Width = DataCellWidth
-                Temp += DataCellWidth
+                CellLeft += DataCellWidth
 
             End If
 
@@ -704,17 +704,17 @@ Partial Public Class MainForm
 
     Private Sub Build_Shift_Row(ByVal Left As Short, ByVal Top As Short)
 
-        Dim Temp As Integer = Left
+        Dim CellLeft As Integer = Left
 
         Add_Row_Button(ShiftButton, Top, "Shift")
         AddHandler ShiftButton.Click, AddressOf ShiftButton_MouseClick
 
-        Temp = Left + HeaderCellWidth
+        CellLeft = Left + HeaderCellWidth
 
         For i As Integer = 1 To ShiftColumns
 
             ShiftLabel(i) = New System.Windows.Forms.Label
-            ShiftLabel(i).Location = New System.Drawing.Point(Temp, Top)
+            ShiftLabel(i).Location = New System.Drawing.Point(CellLeft, Top)
             Me.Controls.Add(ShiftLabel(i))
 
             With ShiftLabel(i)
@@ -753,20 +753,20 @@ Partial Public Class MainForm
                     Case 1, 6
 
                         .Width = CInt(DataCellWidth * 1.5 + DataCellWidth)
-                        ' Temp is an Integer, so a fractional width such as 2.5 × 61 = 152.5 is
+                        ' CellLeft is an Integer, so a fractional width such as 2.5 × 61 = 152.5 is
                         ' rounded on assignment.
-                        Temp += DataCellWidth * 1.5 + DataCellWidth
+                        CellLeft += DataCellWidth * 1.5 + DataCellWidth
                         .BackColor = ShadedOutColor
 
                     Case 2, 3, 4, 7, 8, 9
 
                         .Width = DataCellWidth
-                        Temp += DataCellWidth
+                        CellLeft += DataCellWidth
 
                     Case 5, 10
 
                         .Width = 2 * DataCellWidth
-                        Temp += 2 * DataCellWidth
+                        CellLeft += 2 * DataCellWidth
                         .BackColor = ShadedOutColor
 
                 End Select

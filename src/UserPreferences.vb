@@ -278,7 +278,7 @@ Public Class UserPreferences
         End Function
 
         Public Function GetHashCode() As Integer
-            Return Me.HashCode(Key)
+            Return HashCode(Key)
         End Function
         Public Overloads Shared Function HashCode(ByVal [Key] As String) As Integer
             Return (UCase([Key])).GetHashCode
