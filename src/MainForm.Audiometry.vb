@@ -15,7 +15,6 @@ Partial Public Class MainForm
 		Dim Index As Short
 		Dim AuditoryStrings() As String
 		Dim FormatOk As Boolean
-		Dim temp As System.Exception
 
 		Dim NumberOfFrequencies As Short
 		Dim TempNumeric As Short
@@ -45,7 +44,7 @@ Partial Public Class MainForm
 				If FormatOk = False Then Exit For
 				Try
 					TempNumeric = Short.Parse(AuditoryStrings(LoopIndex - NumberOfFrequencies))
-				Catch temp
+				Catch ex As Exception
 					' Short.Parse accepts trailing whitespace, including CR and LF, so a number in
 					' the last field still parses. Only "NR" or an empty field that carries the
 					' line break (CR LF) that the writer ends the record with needs its own match here.
@@ -76,7 +75,7 @@ Partial Public Class MainForm
 				For LoopIndex = NumberOfFrequencies To NumberOfFrequencies + NumberOfFrequencies - 1
 					Try
 						Current(LoopIndex + 1) = Short.Parse(AuditoryStrings(LoopIndex - NumberOfFrequencies))
-					Catch temp
+					Catch ex As Exception
 						If AuditoryStrings(LoopIndex - NumberOfFrequencies) = "NR" Or AuditoryStrings(LoopIndex - NumberOfFrequencies) = "NR" & vbCrLf Then
 							' A stored NR shows as 100 in the grid, the same value the No button
 							' stores when it records no response.
@@ -202,10 +201,7 @@ Partial Public Class MainForm
 		'Get path and creates a save file dialog named "MySaveFileDialog"
 		Dim DataString As String
 		Dim loopvar As Short
-		Dim HasSplitHappened As Boolean = False
 		Dim myStream As StreamWriter
-		Dim temp As System.UnauthorizedAccessException
-		Dim temp2 As System.SystemException
 
 		Dim Result As DialogResult
 
@@ -439,9 +435,9 @@ Partial Public Class MainForm
 				myStream = New StreamWriter(MySaveFileDialog.FileName)
 				myStream.Write(DataString & vbCrLf)
 				myStream.Close()
-			Catch temp
+			Catch ex As UnauthorizedAccessException
 				MessageBox.Show(message016)
-			Catch temp2
+			Catch ex As SystemException
 				MessageBox.Show(message015)
 			End Try
 		End If
