@@ -531,10 +531,9 @@ Partial Public Class MainForm
 		End If
 
 		'handles the updating of grid and therefore modifies appropriate fields (i.e., title strings using ordinals in description)
-		If LeftCurrentFilename = vbNullString = False Then
-			' The test above reads as (LeftCurrentFilename = vbNullString) = False. VB treats
-			' Nothing and "" as equal there, so "(Modified)" is added only when a file name
-			' exists. Only the selected ear's tooltip changes.
+		If LeftCurrentFilename <> vbNullString Then
+			' VB treats Nothing and "" as equal here, so "(Modified)" is added only when a file
+			' name exists. Only the selected ear's tooltip changes.
 			If LeftSelected = True Then
 				LeftCurrentToolTipMessage = "Left = " & LeftCurrentFilename & " " & "(Modified)"
 			End If
@@ -544,7 +543,7 @@ Partial Public Class MainForm
 			End If
 		End If
 
-		If RightCurrentFilename = vbNullString = False Then
+		If RightCurrentFilename <> vbNullString Then
 			If RightSelected = True Then
 				RightCurrentToolTipMessage = "Right = " & RightCurrentFilename & " " & "(Modified)"
 			End If

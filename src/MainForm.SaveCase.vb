@@ -57,7 +57,7 @@ Partial Public Class MainForm
 
         ' A case with no stored location goes through the dialog. Once CaseLocation holds a path,
         ' Save writes there without asking and replaces that file.
-        If CaseLocation Is Nothing = True Then
+        If CaseLocation Is Nothing Then
 
             SaveFile.Filter = "TELROMEX (*.mcf)|*.mcf|All Files (*.*)|*.*"
             SaveFile.FileName = ""
