@@ -16,10 +16,8 @@ Partial Public Class MainForm
 		Dim AuditoryStrings() As String
 		Dim FormatOk As Boolean
 
-		Dim NumberOfFrequencies As Short
+		Const NumberOfFrequencies As Short = 7
 		Dim TempNumeric As Short
-
-		NumberOfFrequencies = 7
 
 		' Index is the cell the context menu was opened on. It is shown as selected only after the
 		' file loads.

@@ -1,5 +1,6 @@
 Imports System.IO
 
+''' <summary>UserPreferences, the public preference store: its file round trip and AutoSave.</summary>
 Public Class PreferenceStoreTests
 
     <Fact>

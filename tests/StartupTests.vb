@@ -1,5 +1,6 @@
 Imports System.IO
 
+''' <summary>Start (the grid and the OSHA tables), Settings > Preferences and Help > About.</summary>
 Public Class StartupTests
 
     <Fact>
